@@ -1,0 +1,18 @@
+using System.Windows.Forms;
+using System.Runtime.InteropServices;
+
+using calravia.StepLogic;
+using calravia.BtESUWizard.parameters;
+using calravia.BtESUWizard.messaging;
+
+namespace calravia.BtESUWizard.internationalization
+{
+	/// <summary>
+	/// Implemented by UI objects that refresh their text when the language changes.
+	/// </summary>
+	[ComVisible(false)]
+	public interface LocalizedObj
+	{
+		void Localize();
+	}
+}

@@ -1,0 +1,64 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents RightRebar4 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents UiCommandBar5 As Janus.Windows.UI.CommandBars.UICommandBar
+    Friend WithEvents rinominaTLC As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents eliminaTLC As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents nuovoTLC1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents eliminaTLC1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents rinominaTLC1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents TopRebar4 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents UiCommandBar6 As Janus.Windows.UI.CommandBars.UICommandBar
+    Friend WithEvents UiCommandComandiDisp As Janus.Windows.UI.CommandBars.UICommandManager
+    Friend WithEvents BottomRebar5 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents nuovoCMDDISP As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents eliminaCMDDISP As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents rinominaCMDDISP As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents LeftRebar5 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents RightRebar5 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents nuovoCMDDISP1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents eliminaCMDDISP1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents rinominaCMDDISP1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents TopRebar5 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents UiCommandBar7 As Janus.Windows.UI.CommandBars.UICommandBar
+    Friend WithEvents UiCommandSelect As Janus.Windows.UI.CommandBars.UICommandManager
+    Friend WithEvents BottomRebar6 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents salvaSELECT As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents LeftRebar6 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents RightRebar6 As Janus.Windows.UI.CommandBars.UIRebar
+    Friend WithEvents salvaSELECT1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents tools1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents lang1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents info1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents tools As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents lang As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents info As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents new4 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents apri1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents save1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents saveas1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents esci1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents updfrw1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents about1 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents apri As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents save As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents saveas As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents esci As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents connetti As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents updfrw As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents about As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents apri2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator3 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents save2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator4 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents connetti2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents Separator5 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents updfrw2 As Janus.Windows.UI.CommandBars.UICommand
+    Friend WithEvents grdCommand As Janus.Windows.GridEX.GridEX
+    Friend WithEvents grdRemoteCommand As Janus.Windows.GridEX.GridEX
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+
+End Class
