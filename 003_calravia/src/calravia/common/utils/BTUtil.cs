@@ -50,7 +50,7 @@ namespace calravia.common.utils
             foreach (FileInfo file in allFiles)
             {
                 // Existing files in dest are overwritten.
-                file.CopyTo(dest + "\\" + file.Name, true);
+                file.CopyTo(Path.Combine(dest, file.Name), true);
                 if (source)
                 {
                     file.Delete();
@@ -65,7 +65,7 @@ namespace calravia.common.utils
 
             foreach (DirectoryInfo folder in Folders)
             {
-                CopyMoveFolder(folder, dest + "\\" + folder.Name, source, moveIfEmpty);
+                CopyMoveFolder(folder, Path.Combine(dest, folder.Name), source, moveIfEmpty);
             }
             // Delete is non-recursive. It succeeds only because files and subfolders were removed
             // above first, so this step must stay last.
@@ -420,7 +420,7 @@ namespace calravia.common.utils
 
         private static string GetZipDirName(string curDir, string baseDir)
         {
-            string res = curDir.Replace(baseDir + "\\", "");
+            string res = curDir.Replace(baseDir + Path.DirectorySeparatorChar, "");
             res = res.Replace("\\", "/");
             return res;
         }
@@ -614,11 +614,11 @@ namespace calravia.common.utils
                         }
 
                         // theEntry could contain \ or /
-                        string normalizedEntryName = theEntry.Name.Replace('/', '\\');
+                        string normalizedEntryName = theEntry.Name.Replace('/', Path.DirectorySeparatorChar);
                         // Entry names may start with a separator. It is stripped because
                         // Path.Combine returns its second argument unchanged when that argument is
                         // rooted, which would ignore destinationFolder.
-                        if (normalizedEntryName.StartsWith("\\"))
+                        if (normalizedEntryName.StartsWith(Path.DirectorySeparatorChar.ToString()))
                         {
                             normalizedEntryName = normalizedEntryName.Substring(1, normalizedEntryName.Length - 1);
                         }
