@@ -14,7 +14,7 @@ rc=${PIPESTATUS[0]}
 total=0; failed=0; errors=0; skipped=0
 while read -r t e f s; do
   total=$((total + t)); errors=$((errors + e)); failed=$((failed + f)); skipped=$((skipped + s))
-done < <(grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$out" | tr -dc '0-9 ,\n' | tr ',' ' ')
+done < <(grep -oE 'Total: +[0-9]+, Errors: +[0-9]+, Failed: +[0-9]+, Skipped: +[0-9]+' "$out" | tr -dc '0-9,\n' | tr ',' ' ')
 rm -f "$out"
 [ "$total" -gt 0 ] || { echo "0 passed, 1 failed"; exit 1; }
 passed=$((total - failed - errors - skipped))

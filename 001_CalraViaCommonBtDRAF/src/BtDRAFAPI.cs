@@ -584,8 +584,7 @@ namespace CalraVia.Common.BtDRAF
         #region CONSTRUCTOR DISTRUCTOR
         public BtDRAF()
         {
-            string LogPath = Environment.GetFolderPath(Environment.SpecialFolder.Personal) +
-                             @"\CalraVia\BtDRAF_0100\Log";
+            string LogPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "CalraVia", "BtDRAF_0100", "Log");
 
             if (!Directory.Exists(LogPath)) Directory.CreateDirectory(LogPath);
 

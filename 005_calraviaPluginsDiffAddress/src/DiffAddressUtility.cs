@@ -319,7 +319,20 @@ namespace calravia.Plugins.DiffAddress
 
         public override void SetValues(ArrayList valuesArray)
         {
-            throw new NotSupportedException();
+            try
+            {
+                this.ItemList = new ArrayList();
+                foreach (string value in valuesArray)
+                    this.ItemList.Add(new DiffAddressItem(new DiffAddressParser(value)));
+            }
+            catch (Exception ex)
+            {
+                LogException("[DiffAddressutility][SetValues]", ex);
+                if (ex is BTException)
+                    System.Windows.Forms.MessageBox.Show(ex.Message, RM.GetString("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                else
+                    System.Windows.Forms.MessageBox.Show(RM.GetString("internalError"), RM.GetString("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+            }
         }
         #endregion Metodi ereditati
     }

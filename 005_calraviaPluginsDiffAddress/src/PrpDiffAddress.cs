@@ -245,7 +245,7 @@ namespace calravia.Plugins.DiffAddress
 
                         if (e.SelectedIndex < 10)
                         {
-                            (_tmpItemList[itemIndex] as DiffAddressItem).ValueParser.SetA(e.SelectedIndex + 1);
+                            (_tmpItemList[itemIndex] as DiffAddressItem).ValueParser.SetA(e.SelectedIndex);
                             (_tmpItemList[itemIndex] as DiffAddressItem).ValueParser.SetAType(ADiffType.Numeric);
                         }
                         else if (e.SelectedIndex == 10)

@@ -144,6 +144,15 @@ namespace GestIR
         [return: MarshalAs(UnmanagedType.U4)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         GestIR.enAnswer ReqReset();
+
+        /// <summary>
+        /// Object types for ObjectType; the stereo command type is 6, the value the library
+        /// keeps as glcObjTypeStereo.
+        /// </summary>
+        public enum eIRObject
+        {
+            tStereoCommand = 6,
+        }
     }
     
     /// <summary>
@@ -154,6 +163,11 @@ namespace GestIR
     public enum enAnswer
     {
         AnsComplete = 0,
+
+        /// <summary>
+        /// Alias of AnsComplete, the name the library's callers use.
+        /// </summary>
+        CMD_OK = AnsComplete,
 
         AnsNoAnswer = 1,
 
@@ -192,6 +206,11 @@ namespace GestIR
     public enum enBaudRate
     {
         BaudRate9600 = 9600,
+
+        /// <summary>
+        /// Alias of BaudRate9600, the name the library's callers use.
+        /// </summary>
+        BR_9600 = BaudRate9600,
 
         BaudRate19200 = 19200,
 

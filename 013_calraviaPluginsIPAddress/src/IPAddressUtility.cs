@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using calravia.common.ResManager;
 using calravia.common.Logging;
 using calravia.common.Exceptions;
-using calravia.Plugins.Common.Utils;
 
 namespace calravia.Plugins.IPAddress
 {

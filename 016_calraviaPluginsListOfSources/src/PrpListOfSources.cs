@@ -12,8 +12,6 @@ using calravia.common.Exceptions;
 
 namespace calravia.Plugins.ListOfSources
 {
-	public delegate void PrpListOfSourcesConfirmClickedEventHandler( ArrayList tmpItemList ) ;
-	
 	public class PrpListOfSources : TiPropertyGrid
 	{
 		private PrpListOfSourcesConfirmClickedEventHandler prpListOfSourcesConfirmClicked ;

@@ -11,7 +11,7 @@ namespace calravia.common.PropertyGrids
     /// Grid with a simple layout
     /// listing protocol operations with a status image
     /// </summary>
-    public class PrpProtocolOperations : PropertyGrid
+    public class PrpProtocolOperations : VisualHint.SmartPropertyGrid.PropertyGrid
     {
         /// <summary>
         /// Self explained messages types
@@ -24,7 +24,9 @@ namespace calravia.common.PropertyGrids
             Error = 2,
             Success = 3,
             Debugmsg = 4,
-            CriticalOperation = 5
+            CriticalOperation = 5,
+            Operation = 6,
+            Result = 7
         }
 
         // !!! Reentrant field
