@@ -26,6 +26,7 @@ namespace calravia.Plugins
         private TableLayoutPanel uiTableLayoutPanel;
         private FlowLayoutPanel uiButtonsPanel;
         private bool _closing;
+        private readonly Form _previousForm;
 
         public event ConfirmClickedEventHandler ConfirmClicked;
         #endregion Members
@@ -34,6 +35,9 @@ namespace calravia.Plugins
         public PluginsForm()
         {
             InitializeComponent();
+            // An editor opened from another editor's grid replaces it as PluginsUtility.GetForm
+            // while it is open; the other one is current again once this one is closed.
+            _previousForm = PluginsUtility.GetForm;
             PluginsUtility.SetResponse(Response.None);
         }
 
@@ -125,6 +129,18 @@ namespace calravia.Plugins
         {
             base.OnFormClosing(e);
             _closing = !e.Cancel;
+        }
+
+        protected override void OnFormClosed(FormClosedEventArgs e)
+        {
+            base.OnFormClosed(e);
+            PluginsUtility.RestoreForm(this, _previousForm);
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            PluginsUtility.RestoreForm(this, _previousForm);
+            base.Dispose(disposing);
         }
 
         private void uiButtonConfirm_Click(object sender, EventArgs e)

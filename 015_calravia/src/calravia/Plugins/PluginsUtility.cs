@@ -91,6 +91,16 @@ namespace calravia.Plugins
         {
             _givenResponse = response;
         }
+
+        /// <summary>
+        /// Makes previousForm the current editor form again when closedForm, now closed, is the
+        /// current one.
+        /// </summary>
+        internal static void RestoreForm(Form closedForm, Form previousForm)
+        {
+            if (_plugForm == closedForm)
+                _plugForm = previousForm;
+        }
         #endregion Properties
 
         #region Methods
