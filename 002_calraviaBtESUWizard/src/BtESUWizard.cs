@@ -6,22 +6,14 @@ using calravia.common.Exceptions;
 using System.Windows.Forms;
 using calravia.common.utils;
 using Janus.Windows.CalendarCombo;
-using LanguageManager.Utility;
-using LanguageManager.Class;
-using calravia.common.BTUserItem;
 using System.IO;
 using SmartPropertyGrid;
-using LanguageManager.Interface;
 
 using System.Linq;
-using Resources;
 
-using calravia.BtESUWizard.uc;
 
 
 using System.Runtime.InteropServices;
-using calravia.BtESUWizard.Wiz.ucs;
-using calravia.BtESUWizard.DB;
 using System.Xml;
 using calravia.BtESUProtocol;
 

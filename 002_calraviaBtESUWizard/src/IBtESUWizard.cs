@@ -6,18 +6,11 @@ using System.Security.Cryptography;
 
 
 using calravia.BtESUWizard.steps;
-using calravia.BtESUWizard.guiObjects;
 using calravia.BtESUWizard.parameters;
 using calravia.BtESUWizard.service;
 using calravia.BtESUWizard.internationalization;
-using calravia.BtESUWizard.messaging;
-using calravia.BtESUWizard.utils;
-using calravia.BtESUWizard.expections;
-using calravia.BtESUWizard.xmlconfig;
 
-using calravia.client.protocol;
 using calravia.common.utils;
-using calravia.common.utils.WizardXmlConfig;
 
 namespace calravia.BtESUWizard
 {

@@ -24,8 +24,8 @@ namespace calravia.BtESUWizard
 
             string[] mergeFilesFa420 = null;
             string firmwareFolder = ".";
-            string wiptDownloadFolder = ".\\tmp";
-            string configurationFolder = ".\\tmpfw";
+            string wiptDownloadFolder = System.IO.Path.Combine(".", "tmp");
+            string configurationFolder = System.IO.Path.Combine(".", "tmpfw");
             string version = "1";
             string pass = "<device-password>";
             string defaultGateway = "INTMM";
@@ -43,7 +43,7 @@ namespace calravia.BtESUWizard
             string opPath = "001";
             int configurationdefault = 0;
             string downgradeFileName = "conf.zip";
-            string logPath = ".\\log";
+            string logPath = System.IO.Path.Combine(".", "log");
             string comm_fid_ico = "openconf";
             string comm_fid_type = "6f453av06xml";
             string comm_fid_xml = "openconf";

@@ -170,7 +170,7 @@ Public Module ModGen
         End Sub
 
         '------------------------------------------------- GESTIONE CONNESSIONE DA PARTE DI LIBRERIA 
-        Public WithEvents glCNN As OleDbConnection
+        Public WithEvents glCNN As Mono.Data.Sqlite.SqliteConnection
         Public glLog As Boolean
         Public glNoCheckPlus As Boolean
         Public glFullPathUPDFrw As String
@@ -198,47 +198,47 @@ Public Module ModGen
                 appdat = "Calberix"
             End If
             glPathCommonApplicationData = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
-            If Not System.IO.Directory.Exists(glPathCommonApplicationData & "\" & appdat) Then
-                System.IO.Directory.CreateDirectory(glPathCommonApplicationData & "\" & appdat)
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(glPathCommonApplicationData, appdat)) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(glPathCommonApplicationData, appdat))
             End If
-            glPathCommonApplicationData = glPathCommonApplicationData & "\" & appdat
+            glPathCommonApplicationData = System.IO.Path.Combine(glPathCommonApplicationData, appdat)
             appusrt = appcom
-            If Not System.IO.Directory.Exists(glPathCommonApplicationData & "\" & appusrt) Then
-                System.IO.Directory.CreateDirectory(glPathCommonApplicationData & "\" & appusrt)
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(glPathCommonApplicationData, appusrt)) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(glPathCommonApplicationData, appusrt))
             End If
-            glPathCommonApplicationData = glPathCommonApplicationData & "\" & appusrt
+            glPathCommonApplicationData = System.IO.Path.Combine(glPathCommonApplicationData, appusrt)
 
             'documenti 
             glPathMyDocument = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
-            If Not System.IO.Directory.Exists(glPathMyDocument & "\" & appdat) Then
-                System.IO.Directory.CreateDirectory(glPathMyDocument & "\" & appdat)
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(glPathMyDocument, appdat)) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(glPathMyDocument, appdat))
             End If
-            glPathMyDocument = glPathMyDocument & "\" & appdat
+            glPathMyDocument = System.IO.Path.Combine(glPathMyDocument, appdat)
             appusrt = appcom
-            If Not System.IO.Directory.Exists(glPathMyDocument & "\" & appusrt) Then
-                System.IO.Directory.CreateDirectory(glPathMyDocument & "\" & appusrt)
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(glPathMyDocument, appusrt)) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(glPathMyDocument, appusrt))
             End If
-            glPathMyDocument = glPathMyDocument & "\" & appusrt
+            glPathMyDocument = System.IO.Path.Combine(glPathMyDocument, appusrt)
 
-            If Not System.IO.Directory.Exists(glPathMyDocument & "\Export") Then
-                System.IO.Directory.CreateDirectory(glPathMyDocument & "\Export")
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(glPathMyDocument, "Export")) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(glPathMyDocument, "Export"))
             End If
-            glPathMyDocumentExport = glPathMyDocument & "\Export"
+            glPathMyDocumentExport = System.IO.Path.Combine(glPathMyDocument, "Export")
 
 
             'LIBRERIE
             glPathCommonApplicationDataLIB = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
-            If Not System.IO.Directory.Exists(glPathCommonApplicationDataLIB & "\" & appdat) Then
-                System.IO.Directory.CreateDirectory(glPathCommonApplicationDataLIB & "\" & appdat)
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(glPathCommonApplicationDataLIB, appdat)) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(glPathCommonApplicationDataLIB, appdat))
             End If
-            glPathCommonApplicationDataLIB = glPathCommonApplicationDataLIB & "\" & appdat
+            glPathCommonApplicationDataLIB = System.IO.Path.Combine(glPathCommonApplicationDataLIB, appdat)
             ' The library folder is named by version, like the registry key, so each version has
             ' its own library data.
             appusrt = "GestIRLIB_" & Format(My.Application.Info.Version.Major, "00") & Format(My.Application.Info.Version.Minor, "00")
-            If Not System.IO.Directory.Exists(glPathCommonApplicationDataLIB & "\" & appusrt) Then
-                System.IO.Directory.CreateDirectory(glPathCommonApplicationDataLIB & "\" & appusrt)
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(glPathCommonApplicationDataLIB, appusrt)) Then
+                System.IO.Directory.CreateDirectory(System.IO.Path.Combine(glPathCommonApplicationDataLIB, appusrt))
             End If
-            glPathCommonApplicationDataLIB = glPathCommonApplicationDataLIB & "\" & appusrt
+            glPathCommonApplicationDataLIB = System.IO.Path.Combine(glPathCommonApplicationDataLIB, appusrt)
         End Sub
 
         ''' <summary>

@@ -46,11 +46,11 @@ Partial Public Class frmMain
         Dim lil As Integer
         Try
             ' The temp folder must exist before Save writes the working copy into it.
-            If Not Directory.Exists(glPathCommonApplicationData & "\temp") Then Directory.CreateDirectory(glPathCommonApplicationData & "\temp")
+            If Not Directory.Exists(System.IO.Path.Combine(glPathCommonApplicationData, "temp")) Then Directory.CreateDirectory(System.IO.Path.Combine(glPathCommonApplicationData, "temp"))
             lsNomePuro = System.IO.Path.GetFileNameWithoutExtension(myFile)
             ' The temp name uses only the base name of myFile. Two projects with the same name in
             ' different folders therefore share this temp path.
-            myfilelocal = glPathCommonApplicationData & "\temp\" & lsNomePuro & ".xml"
+            myfilelocal = System.IO.Path.Combine(glPathCommonApplicationData, "temp", lsNomePuro & ".xml")
             ' The UTF-16 declaration set here decides the encoding that xmlDoc.Save uses later.
             xmlDoc.LoadXml("<?xml version=""1.0"" encoding=""UTF-16"" ?>" & _
                            "<CONFIGURATORE></CONFIGURATORE>")
@@ -323,16 +323,16 @@ Partial Public Class frmMain
             Next
             ' File.Exists returns a Boolean. Stored in an Integer, True becomes -1, which the next
             ' If still treats as true.
-            lx = File.Exists(myfilelocal)
-            If lx Then File.Delete(myfilelocal)
+            lx = System.IO.File.Exists(myfilelocal)
+            If lx Then System.IO.File.Delete(myfilelocal)
             ' The document is first saved to the temp copy. The project file is replaced only
             ' after Save succeeds, so a failed save leaves any existing project file as it was.
             ' Save writes UTF-16 because of the declaration given in LoadXml.
             xmlDoc.Save(myfilelocal)
             ' Overwrite is True, so an existing project file with this name is replaced without
             ' asking.
-            File.Copy(myfilelocal, myFile, True)
-            File.Delete(myfilelocal)
+            System.IO.File.Copy(myfilelocal, myFile, True)
+            System.IO.File.Delete(myfilelocal)
         Catch ex As Exception
             ' The message shows only the exception text. Nothing is written to the project file
             ' unless the copy step was reached.

@@ -8,10 +8,39 @@ Partial Public Class frmMain
         IRRead = 2
         IRReadWriteCS = 3
         StereoControl = 4
+        ' Spellings used by the host programs and the library itself.
+        Test = StandAlone
+        REMOTECONTROL = IRRead
+        STEREO = StereoControl
+        AppFromFile = StereoControl
     End Enum
     Enum enBrand As Integer
         BrandCalravia = 10 '0A
         BrandCalberix = 20 '14
+        ' Spellings used by the callers. Each is set over the constructor's default brand
+        ' (BrandCalravia), so each names the other vendor: ZENTEVIK gets its red group box,
+        ' WSTLBR (the stereo program's brand) its folder and firmware-updater option.
+        ZENTEVIK = BrandCalberix
+        WSTLBR = BrandCalberix
+    End Enum
+    ''' <summary>
+    ''' The library's modes as PresetApp and ReloadRes name them: the catalogue program on its own
+    ''' (menus, status bar), the reader hosted in another program (selection panel) and the
+    ''' stereo controller.
+    ''' </summary>
+    Enum eOperatingMode As Integer
+        Release = enModeType.StandAlone
+        Development = enModeType.IRRead
+        Preview = enModeType.StereoControl
+    End Enum
+    Enum enOperatingMode As Integer
+        enOperatingMulti = enModeType.IRRead
+        enOperatingStereo = enModeType.StereoControl
+    End Enum
+    ''' <summary>frmNew.lcAction: Save (0) ends after the insert, Next (1) goes on to the next level.</summary>
+    Enum enActionData As Integer
+        NewBrand = 0
+        NewTypeDevice = 1
     End Enum
 
     Public Delegate Sub AppEndEventHandler(ByVal Forced As Boolean)
@@ -26,7 +55,7 @@ Partial Public Class frmMain
     Private Sub updfrw_Click(ByVal sender As System.Object, ByVal e As Janus.Windows.UI.CommandBars.CommandEventArgs) Handles updfrw.Click
         Dim Parametri As String
         Dim MyCulture As String
-        If File.Exists(glFullPathUPDFrw) Then
+        If System.IO.File.Exists(glFullPathUPDFrw) Then
             Parametri = ""
             If glLog Then
                 Parametri = Parametri & " /LOG" & " "
@@ -163,8 +192,6 @@ Partial Public Class frmMain
     End Sub
 
 #End Region
-
-    Public Property UICulture() As String
 
     Public Sub New()
 

@@ -123,7 +123,7 @@ Partial Public Class frmMain
         OpenFileDialog1.ShowDialog()
         If OpenFileDialog1.FileName <> "" Then
             Try
-                If File.Exists(OpenFileDialog1.FileName) Then
+                If System.IO.File.Exists(OpenFileDialog1.FileName) Then
                     ' Err.Raise turns a failed check into an exception, so every failure ends in
                     ' the single Catch message that shows the reason.
                     If Validate_SignDB(OpenFileDialog1.FileName, False, mymsgerr) = False Then Err.Raise(10001, , mymsgerr)
@@ -136,12 +136,7 @@ Partial Public Class frmMain
                     AnA_BRANDTableAdapter.Connection.Close() : AnA_REMOTE_COMMANDTableAdapter.Connection.Close()
                     AnA_COMMANDTableAdapter.Connection.Close() : SelecteD_COMMANDTableAdapter.Connection.Close()
                     Dim strConnActive As String = glCNN.ConnectionString
-                    strConnNew = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _
-                                              glFileWork & _
-                                              "" _
-                                              & "" & _
-                                             "" _
-                                             & ";Jet OLEDB:Database Password=<DB_PASSWORD>; Mode=12"
+                    strConnNew = "Data Source=" & glFileWork & ";Version=3"
 
                     glCNN.ConnectionString = strConnNew
                     glCNN.Open() : AnA_TYPE_DEVICETableAdapter.Connection = glCNN
@@ -220,7 +215,7 @@ GOON:
                     ' The connection is closed so the database file can be copied while no
                     ' connection is using it. It is reopened once the copy succeeds.
                     glCNN.Close()
-                    File.Copy(Me.AnA_DBTableAdapter.Connection.DataSource, SaveFileDialog1.FileName, True)
+                    System.IO.File.Copy(New Mono.Data.Sqlite.SqliteConnectionStringBuilder(Me.AnA_DBTableAdapter.Connection.ConnectionString).DataSource, SaveFileDialog1.FileName, True)
                     glCNN.Open()
                     ' glDbSaved marks the working database as saved to a file; any later change
                     ' through UpdateData or a check change sets it back to False.
@@ -284,28 +279,32 @@ GOON:
         Dim strConn As String
         ' An empty backup folder setting falls back to the "system" folder.
         If glFolderBckDB = "" Then glFolderBckDB = "system"
-        If File.Exists(glPathCommonApplicationData & "\" & glFolderBckDB & "\GestIR.bck") = True Then
+        ' The empty catalogue template ships beside the library (system/GestIR.bck) and is put in
+        ' the backup folder the first time, where an installer would have placed it.
+        Dim shippedTemplate As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location), "system", "GestIR.bck")
+        If Not System.IO.File.Exists(System.IO.Path.Combine(glPathCommonApplicationData, glFolderBckDB, "GestIR.bck")) AndAlso System.IO.File.Exists(shippedTemplate) Then
+            Directory.CreateDirectory(System.IO.Path.Combine(glPathCommonApplicationData, glFolderBckDB))
+            System.IO.File.Copy(shippedTemplate, System.IO.Path.Combine(glPathCommonApplicationData, glFolderBckDB, "GestIR.bck"))
+        End If
+        If System.IO.File.Exists(System.IO.Path.Combine(glPathCommonApplicationData, glFolderBckDB, "GestIR.bck")) = True Then
             Try
 
                 If glCNN.State = ConnectionState.Open Then glCNN.Close()
 
-                If Directory.Exists(glPathCommonApplicationDataLIB & "\" & "dat") = False Then
-                    Directory.CreateDirectory(glPathCommonApplicationDataLIB & "\" & "dat")
+                If Directory.Exists(System.IO.Path.Combine(glPathCommonApplicationDataLIB, "dat")) = False Then
+                    Directory.CreateDirectory(System.IO.Path.Combine(glPathCommonApplicationDataLIB, "dat"))
                 End If
 
-                strPath = glPathCommonApplicationDataLIB & "\" & "dat\GestIR.mdb"
+                strPath = System.IO.Path.Combine(glPathCommonApplicationDataLIB, "dat", "GestIR.mdb")
                 ' The template is copied only when no working GestIR.mdb exists yet. An existing
                 ' file is reused with its old contents, which is why the caller deletes every
                 ' table afterwards.
-                If File.Exists(glPathCommonApplicationDataLIB & "\" & "dat\GestIR.mdb") = False Then
-                    File.Copy(glPathCommonApplicationData & "\" & glFolderBckDB & "\GestIR.bck", strPath, True)
+                If System.IO.File.Exists(System.IO.Path.Combine(glPathCommonApplicationDataLIB, "dat", "GestIR.mdb")) = False Then
+                    System.IO.File.Copy(System.IO.Path.Combine(glPathCommonApplicationData, glFolderBckDB, "GestIR.bck"), strPath, True)
                 End If
                 If Validate_SignDB(strPath, True, ERROUT) = True Then
 
-                    strConn = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _
-                                          strPath & _
-                                           "" _
-                                          & ";Jet OLEDB:Database Password=<DB_PASSWORD>; Mode=12"
+                    strConn = "Data Source=" & strPath & ";Version=3"
 
 
                     glCNN.ConnectionString = strConn
@@ -382,7 +381,7 @@ GOON:
         Dim locstr As String
         Dim comportobj As Janus.Windows.EditControls.UIComboBox = comport1.Control
 
-        comportobj.ComboStyle = ComboStyle.DropDownList
+        comportobj.ComboStyle = Janus.Windows.EditControls.ComboStyle.DropDownList
         comportobj.Items.Clear()        'Clear previous items '
         comportobj.SelectedItem = Nothing
         For Each locstr In My.Computer.Ports.SerialPortNames

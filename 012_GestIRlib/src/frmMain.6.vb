@@ -38,7 +38,7 @@ Partial Public Class frmMain
                     .SelectedItem = .Items(.Items.Count - 1)
                 End If
             Next
-            glCNN = New OleDb.OleDbConnection
+            glCNN = New Mono.Data.Sqlite.SqliteConnection
             If .SelectedItem Is Nothing Then .SelectedValue = .Items(1).Index
         End With
 
@@ -139,7 +139,7 @@ Partial Public Class frmMain
         ' Any error while opening or reading the file jumps to ERR_SIGN with NOFile_OK still
         ' False, which is reported as ERRNOTDB.
         On Error GoTo ERR_SIGN
-        Dim oCNN As New OleDb.OleDbConnection
+        Dim oCNN As New Mono.Data.Sqlite.SqliteConnection
         Dim riga As TiTotalIRDataSet.ANA_DBRow
         Dim Key_OK As Boolean
         Dim NOFile_OK As Boolean
@@ -148,9 +148,7 @@ Partial Public Class frmMain
 
         ' In the OLE DB connection string, Mode=12 opens the database share-exclusive, so no other
         ' connection can hold it while the table is rewritten.
-        oCNN.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _
-        File2Sign & _
-     ";Jet OLEDB:Database Password=DB_PASSWORD_PLACEHOLDER; Mode=12"
+        oCNN.ConnectionString = "Data Source=" & File2Sign & ";Version=3"
         oCNN.Open()
         Me.AnA_DBTableAdapter.Connection = oCNN
         Me.AnA_DBTableAdapter.Fill(Me.TiTotalIRDataSet.ANA_DB)

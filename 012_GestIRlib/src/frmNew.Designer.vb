@@ -107,13 +107,13 @@ Partial Class frmNew
         '
         'cmbTypology
         '
-        Me.cmbTypology.DataSource = Me.TiTotalIRDataSet
-        Me.cmbTypology.DisplayMember = "ANA_TYPE_DEVICE.DESCRI"
+        Me.cmbTypology.DataSource = Me.TiTotalIRDataSet.ANA_TYPE_DEVICE
+        Me.cmbTypology.DisplayMember = "DESCRI"
         Me.cmbTypology.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbTypology.FormattingEnabled = True
         resources.ApplyResources(Me.cmbTypology, "cmbTypology")
         Me.cmbTypology.Name = "cmbTypology"
-        Me.cmbTypology.ValueMember = "ANA_TYPE_DEVICE.ID_TYPE_DEVICE"
+        Me.cmbTypology.ValueMember = "ID_TYPE_DEVICE"
         '
         'optBrand
         '

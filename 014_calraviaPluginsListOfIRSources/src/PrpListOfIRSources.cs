@@ -1,7 +1,9 @@
+using System;
 using System.Collections;
 using System.Windows.Forms;
 
 using SmartPropertyGrid;
+using VisualHint.SmartPropertyGrid;
 
 namespace calravia.Plugins.ListOfIRSources
 {
@@ -16,6 +18,102 @@ namespace calravia.Plugins.ListOfIRSources
     public class PrpListOfIRSources : PluginsPropertyGrid
     {
         public event PrpListOfIRSourcesConfirmClickedEventHandler ConfirmClicked;
+
+		#region Constructor
+
+		/// <summary>
+		/// Subscribes to the plugin form's confirm button and to the item manager's add and remove
+		/// buttons, so the form and the manager must exist when this grid is built.
+		/// </summary>
+		internal PrpListOfIRSources()
+		{
+			((PluginsForm)PluginsUtility.GetForm).ConfirmClicked += new ConfirmClickedEventHandler(GetForm_ConfirmClicked);
+			if (PluginsUtility.GetItemManager != null)
+			{
+				PluginsUtility.GetItemManager.AddClicked += new AddClickedEventHandler(AddItem);
+				PluginsUtility.GetItemManager.DeleteClicked += new DeleteClickedEventHandler(DeleteItem);
+			}
+		}
+
+		#endregion
+
+		#region Event handlers
+
+		/// <summary>
+		/// Hands the edited list to the utility, which copies it into its stored list.
+		/// </summary>
+		private void GetForm_ConfirmClicked()
+		{
+			if (ConfirmClicked != null)
+				ConfirmClicked(PluginsItemList);
+		}
+
+		/// <summary>
+		/// The "..." button of a row: edits a copy of the row's IR source in its own editor and, on
+		/// confirm, puts the copy in the row's place.
+		/// </summary>
+		private void ListOfIRSources_ChangeItem(PluginsItem item)
+		{
+			int rowId = SelectedPropertyEnumerator.Property.Id;
+			ListOfIRSourcesForm form = new ListOfIRSourcesForm();
+			PrpListOfIRSourcesItem grid = new PrpListOfIRSourcesItem((ListOfIRSourcesItem)item);
+			form.DrawFormElement(grid, 0, 0, 2);
+			form.Text = ListOfIRSourcesUtility.RM.GetString("irSource");
+			form.Height = 300;
+			form.ConfirmClicked += delegate
+			{
+				if (grid.AreAllValuesAccepted())
+				{
+					form.DialogResult = DialogResult.OK;
+					form.Close();
+				}
+			};
+			if (form.ShowDialog(FindForm()) == DialogResult.OK)
+			{
+				PluginsItemList[rowId - 1] = item;
+				RePopulate(rowId);
+			}
+			form.Dispose();
+		}
+
+		/// <summary>
+		/// Appends an IR source with a default description and the first command of the range for
+		/// each of its four commands, and selects it.
+		/// </summary>
+		private void AddItem()
+		{
+			int first = ListOfIRSourcesUtility.RangeId[0];
+			PluginsItemList.Add(new ListOfIRSourcesItem(new ListOfIRSourcesEntity(
+				ListOfIRSourcesUtility.RM.GetString("defaultDescr", PluginsItemList.Count + 1), first, first, first, first)));
+			RePopulate(PluginsItemList.Count);
+		}
+
+		/// <summary>
+		/// Removes the IR source of the selected row (nothing with the root selected).
+		/// </summary>
+		private void DeleteItem()
+		{
+			PropertyEnumerator selected = SelectedPropertyEnumerator;
+			if (selected == null || selected.Property == null || selected.Property.Id <= 0)
+				return;
+			PluginsItemList.RemoveAt(selected.Property.Id - 1);
+			RePopulate(Math.Min(selected.Property.Id, PluginsItemList.Count));
+		}
+
+		#endregion
+
+		/// <summary>
+		/// Shows the IR sources; one IR source only may be added unless isMultiple.
+		/// </summary>
+		public override void Populate(string label, ArrayList tmpPluginsItemList, int focusIndex, bool isMultiple)
+		{
+			base.Populate(label, tmpPluginsItemList, focusIndex, isMultiple);
+			if (PluginsUtility.GetItemManager != null)
+			{
+				PluginsUtility.GetItemManager.uiButtonAdd.Enabled = isMultiple || ElementNumber == 0;
+				PluginsUtility.GetItemManager.uiButtonRemove.Enabled = ElementNumber > 0;
+			}
+		}
 
 		#region Protected methods (Overridden)
 

@@ -124,6 +124,7 @@ namespace VisualHint.SmartPropertyGrid
         {
             UnderlyingType = type ?? (value != null ? value.GetType() : typeof(string));
             _value = value;
+            PreviousValue = value;
             ReadOnly = readOnly;
         }
 

@@ -101,4 +101,19 @@ namespace UPNPLib
             }
         }
     }
+
+    /// <summary>
+    /// Set when the program ends: the threads that follow the network stop, as Mono does not end a program
+    /// while a thread waits on a socket.
+    /// </summary>
+    internal static class ProgramEnd
+    {
+        public static volatile bool Reached;
+
+        static ProgramEnd()
+        {
+            AppDomain.CurrentDomain.ProcessExit += delegate { Reached = true; };
+            AppDomain.CurrentDomain.DomainUnload += delegate { Reached = true; };
+        }
+    }
 }

@@ -123,10 +123,15 @@ namespace UPNPLib
             private void Follow(Socket announcements)
             {
                 byte[] buffer = new byte[8192];
-                while (true)
+                while (!ProgramEnd.Reached)
                 {
                     int n;
-                    try { n = announcements.Receive(buffer); }
+                    try
+                    {
+                        if (!announcements.Poll(200000, SelectMode.SelectRead))
+                            continue;
+                        n = announcements.Receive(buffer);
+                    }
                     catch (SocketException) { return; }
                     HttpMessage m = HttpMessage.Parse(Encoding.UTF8.GetString(buffer, 0, n));
                     if (!m.StartLine.StartsWith("NOTIFY", StringComparison.Ordinal) || !Matches(m["NT"]))
@@ -136,6 +141,7 @@ namespace UPNPLib
                     else if (m["NTS"] == "ssdp:byebye")
                         Gone(Udn(m["USN"]));
                 }
+                announcements.Close();
             }
 
             private bool Matches(string nt)

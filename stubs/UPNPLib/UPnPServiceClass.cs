@@ -102,8 +102,10 @@ namespace UPNPLib
 
             private static void Accept()
             {
-                while (true)
+                while (!ProgramEnd.Reached)
                 {
+                    if (!_listener.Server.Poll(200000, SelectMode.SelectRead))
+                        continue;
                     TcpClient client = _listener.AcceptTcpClient();
                     ThreadPool.QueueUserWorkItem(delegate { Serve(client); });
                 }

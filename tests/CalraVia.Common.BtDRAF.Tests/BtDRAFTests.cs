@@ -31,7 +31,8 @@ namespace CalraVia.Common.BtDRAF.Tests
         {
             // the find of the test goes on reporting (the devices' byebye): its log stops before its folder goes
             if (_draf != null) _draf.IsLogging = false;
-            if (Directory.Exists(_logPath)) Directory.Delete(_logPath, true);
+            try { if (Directory.Exists(_logPath)) Directory.Delete(_logPath, true); }
+            catch (IOException) { } // a line still being appended by the find's own thread
         }
 
         private static StandInDevice Start(string deviceType, string udn, string friendlyName)

@@ -71,13 +71,23 @@ namespace calravia.Plugins.Tests
         /// Opens the plug-in's editor and, once it is on screen, runs drive on it; a failure in
         /// drive closes the editor and is thrown after Show returns.
         /// </summary>
-        private static void ShowAndDrive(PluginsUtility plugin, Action<PluginsForm, PluginsPropertyGrid> drive)
+        internal static void ShowAndDrive(PluginsUtility plugin, Action<PluginsForm, BTPropertyGrid> drive)
+        {
+            ShowAndDrive(plugin.Show, drive);
+        }
+
+        /// <summary>
+        /// Runs open (which shows an editor modally, also from inside another editor) and drives
+        /// the editor form it opens.
+        /// </summary>
+        internal static void ShowAndDrive(Action open, Action<PluginsForm, BTPropertyGrid> drive)
         {
             Exception failure = null;
+            Form[] before = Application.OpenForms.Cast<Form>().ToArray();
             Timer timer = new Timer { Interval = 200 };
             timer.Tick += delegate
             {
-                PluginsForm form = Application.OpenForms.OfType<PluginsForm>().LastOrDefault(f => f.Visible);
+                PluginsForm form = Application.OpenForms.OfType<PluginsForm>().LastOrDefault(f => f.Visible && !before.Contains(f));
                 if (form == null)
                     return;
                 timer.Stop();
@@ -92,17 +102,23 @@ namespace calravia.Plugins.Tests
                 }
             };
             timer.Start();
-            plugin.Show();
-            timer.Dispose();
+            try
+            {
+                open();
+            }
+            finally
+            {
+                timer.Dispose();
+            }
             if (failure != null)
                 throw failure;
         }
 
-        private static PluginsPropertyGrid FindGrid(Control parent)
+        private static BTPropertyGrid FindGrid(Control parent)
         {
             foreach (Control child in parent.Controls)
             {
-                PluginsPropertyGrid grid = child as PluginsPropertyGrid ?? FindGrid(child);
+                BTPropertyGrid grid = child as BTPropertyGrid ?? FindGrid(child);
                 if (grid != null)
                     return grid;
             }
@@ -110,7 +126,7 @@ namespace calravia.Plugins.Tests
         }
 
         /// <summary>Types text into the editor of property id (or picks index text of a list) and leaves it.</summary>
-        private static void Edit(PluginsPropertyGrid grid, int id, string text)
+        internal static void Edit(BTPropertyGrid grid, int id, string text)
         {
             grid.SelectProperty(grid.FindProperty(id));
             Control editor = grid.FindProperty(id).Property.InPlaceCtrlInAction;

@@ -1,9 +1,7 @@
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
 
-using calravia.StepLogic;
 using calravia.BtESUWizard.parameters;
-using calravia.BtESUWizard.messaging;
 
 namespace calravia.BtESUWizard.internationalization
 {

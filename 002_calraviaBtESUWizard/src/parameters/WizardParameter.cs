@@ -4,8 +4,6 @@ using System.Management;
 using System.Runtime.InteropServices;
 
 using calravia.common.utils;
-using calravia.BtESUWizard.expections;
-using calravia.BtESUWizard.utils;
 
 namespace calravia.BtESUWizard.parameters
 {
@@ -39,7 +37,9 @@ namespace calravia.BtESUWizard.parameters
 		FirmwareUpdate = 7,
 		FirmwareUpdateRecovery = 8,
 		FirmwareUpdateUboot = 9,
-		FirmwareUpdateLastFwVersion = 10
+		FirmwareUpdateLastFwVersion = 10,
+		Download = DownloadFullConfiguration,
+		Upload = UploadConf
 	}
 	
 	[ComVisible(false)]
@@ -49,7 +49,8 @@ namespace calravia.BtESUWizard.parameters
 	public enum OperationStatus
 	{
 		running = 0,
-		notRunning = 1
+		notRunning = 1,
+		Running = running
 	}
 
 	/// <summary>
@@ -62,7 +63,9 @@ namespace calravia.BtESUWizard.parameters
 		public enum RunningMode
 		{
 			opInited,
-			opNotInited
+			opNotInited,
+			Embedded = opInited,
+			Standalone = opNotInited
 		}
 		
 		public enum ExtraManagementEnum

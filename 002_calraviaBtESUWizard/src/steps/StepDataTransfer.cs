@@ -5,11 +5,9 @@ using calravia.BtESUProtocol;
 using System.IO;
 using System.Runtime.InteropServices;
 using System.Threading;
-using LanguageManager;
 using calravia.common.PropertyGrids;
 using calravia.common.utils;
 using calravia.BtESUWizard.service;
-using Exceptions;
 using calravia.BtESUWizard.utility;
 using calravia.BtESUWizard.internationalization;
 using calravia.BtESUWizard.parameters;
@@ -462,6 +460,12 @@ namespace calravia.BtESUWizard.steps
                             case OperationType.FirmwareUpdateLastFwVersion:
                                 StartFirmwareUpdateLastFwVersion();
                                 break;
+                            case OperationType.DownloadConfiguration:
+                                StartDownloadConfOnly(WizardParameter.FilesTransferList.Find(f => !f.IsExtra));
+                                break;
+                            case OperationType.FirmwareUpdateRecovery:
+                                StartRecoveryUpdate();
+                                break;
                         }
                     }
                     catch (System.Exception ex)
@@ -879,8 +883,9 @@ namespace calravia.BtESUWizard.steps
                 bool restartAfterOperation = (downloadPhase == (nFileInFtranList - 1));
                 FillParamsForDownloadExtra(ref paramsDownConf, fInfo.Folder, fInfo.Name, fInfo.Pwd, restartAfterOperation);
                 btESUProtocol.BeginDownloadExtra(pdc, ref paramsDownConf);
-                // On failure the operation has already been logged and ended.
-                if (!DefaultGetSynchResult(WizardParameter.OperType, btESUProtocol, false))
+                // On failure the operation has already been logged and ended; the last extra also
+                // ends it on success when no configuration follows.
+                if (!DefaultGetSynchResult(WizardParameter.OperType, btESUProtocol, restartAfterOperation && !downloadConfOnly))
                     return;
 
                 downloadPhase++;
@@ -1032,6 +1037,8 @@ namespace calravia.BtESUWizard.steps
             {
                 StartDownloadConfOnly(configuratorCfgFInfo);
             }
+            else
+                DefaultEndOperation(OpResult.Success, resultCode);
 
         }
 
@@ -1202,6 +1209,7 @@ namespace calravia.BtESUWizard.steps
 
                 di.Status = btESUProtocol.GetDeviceInfo(ProtocolHelper.DeviceInfos.Status);
                 di.PicVersion = btESUProtocol.GetDeviceInfo(ProtocolHelper.DeviceInfos.PICVersion);
+                WizardParameter.DevInfo = di;
             }
             catch (System.Exception)
             {
@@ -1383,18 +1391,18 @@ namespace calravia.BtESUWizard.steps
                 {
                     // The uploaded configuration archive is extracted into the project temporary
                     // folder.
-                    BTUtil.UnzipAll(WizardParameter.ProjectTmpFolder + "\\" + WizardParameter.ZipConfFileName, WizardParameter.DefaultPwd, WizardParameter.ProjectTmpFolder, true, true);
+                    BTUtil.UnzipAll(Path.Combine(WizardParameter.ProjectTmpFolder, WizardParameter.ZipConfFileName), WizardParameter.DefaultPwd, WizardParameter.ProjectTmpFolder, true, true);
                 }
                 catch (System.Exception)
                 {
-                    SafeUpdateList(PrpProtocolOperations.PrpGridMessageType.Error, GenericUtility.RM.GetString("err.UnableToUnzipFile", WizardParameter.ProjectTmpFolder + "\\" + WizardParameter.ZipConfFileName));
+                    SafeUpdateList(PrpProtocolOperations.PrpGridMessageType.Error, GenericUtility.RM.GetString("err.UnableToUnzipFile", Path.Combine(WizardParameter.ProjectTmpFolder, WizardParameter.ZipConfFileName)));
                     EndOfOperation(OpResult.Fail);
                     return;
                 }
 
                 // The archive is deleted only after a successful extraction; a failed one leaves
                 // it in place.
-                File.Delete(WizardParameter.ProjectTmpFolder + "\\" + WizardParameter.ZipConfFileName);
+                File.Delete(Path.Combine(WizardParameter.ProjectTmpFolder, WizardParameter.ZipConfFileName));
                 SafeUpdateList(PrpProtocolOperations.PrpGridMessageType.Info, GenericUtility.RM.GetString("gen.msg.unzip"));
                 SafeUpdateList(PrpProtocolOperations.PrpGridMessageType.Info, GenericUtility.RM.GetString(btESUProtocol.ErrorCodeToStr(resultCode)));
 

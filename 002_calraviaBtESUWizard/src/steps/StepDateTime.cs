@@ -4,7 +4,6 @@ using calravia.BtESUWizard.parameters;
 using calravia.BtESUWizard.service;
 using calravia.BtESUWizard.internationalization;
 using calravia.BtESUWizard.utility;
-using Exceptions;
 
 namespace calravia.BtESUWizard.steps
 {

@@ -6,7 +6,6 @@ using calravia.BtESUWizard.service;
 using calravia.BtESUWizard.internationalization;
 using System.IO;
 using Janus.Windows.GridEX.EditControls;
-using Exceptions;
 
 namespace calravia.BtESUWizard.steps
 {

@@ -99,12 +99,12 @@ namespace calravia.TiIntMM.Managers
         /// </summary>
         public static void CreateFolder(FolderType folder)
         {
-          ClearFolder(folder, BTUtil.DeleteOptions.None);
+          ClearFolder(folder, BTUtil.DeleteOptions.filesAndSubdirectories);
           BTUtil.CreateFolder(foldersDB[folder].Path);
 
         }
 
-        public static void ClearFolder(FolderType folder, BTUtil.DeleteOptions opt)
+        public static void ClearFolder(FolderType folder, BTUtil.DeleteOptions opt = BTUtil.DeleteOptions.filesAndSubdirectories)
         {
             try
             {
@@ -141,7 +141,7 @@ namespace calravia.TiIntMM.Managers
                 if ((FoldersToExclude & (int)f.FolderType) != (int)f.FolderType)
                 {
                     if (f.FolderAttribute == FolderAttribute.temporary)
-                        BTUtil.ClearFolder(f.Path, BTUtil.DeleteOptions.None);
+                        BTUtil.ClearFolder(f.Path, BTUtil.DeleteOptions.filesAndSubdirectories);
 
                     BTUtil.CreateFolder(f.Path);
                 }
@@ -157,7 +157,7 @@ namespace calravia.TiIntMM.Managers
             foreach (Folder f in foldersDB.Values)
             {
                 if (f.FolderAttribute == FolderAttribute.temporary)
-                    BTUtil.ClearFolder(f.Path, BTUtil.DeleteOptions.None);
+                    BTUtil.ClearFolder(f.Path, BTUtil.DeleteOptions.filesAndSubdirectories);
             }
 
         }

@@ -5,10 +5,6 @@ using System.Windows.Forms;
 
 using Janus.Windows.UI.StatusBar;
 
-using calravia.IntMMManager.Windows.Managers;
-
-using calravia.iMsgServer.Enums;
-
 namespace calravia.TiIntMM.Managers
 {
     /// <summary>

@@ -150,31 +150,6 @@ namespace calravia.TiIntMM.Managers
 
 namespace calravia.TiIntMM.Managers
 {
-    internal enum FolderAttribute
-    {
-        temporary,
-        permanent
-    };
-
-    /// <summary>
-    /// Each member is a single distinct bit (0x01, 0x02, 0x04 ... 0x2000), so folder kinds can be
-    /// combined with | and tested with &amp;, e.g. logFolder | iniFolder = 0x30.
-    /// </summary>
-    public enum FolderType
-    {
-        temporaryFolder = 0x01,
-        servicePackFolder = 0x02, 
-        systemFolder = 0x04, 
-        skinFolder = 0x08, 
-        logFolder = 0x10, 
-        iniFolder = 0x20, 
-        projectHome = 0x40,
-        gestIrDB = 0x80,
-        irFiles = 0x100,
-        extraTmpFolder = 0x200,
-        cfgRestore = 0x2000,
-    }
-
     internal delegate void StepChangedEventHandler(WizardManager.WizardStep currentStep);
 
     internal delegate void ProjectFileStatusChangeEventHandler(object source,

@@ -1341,7 +1341,7 @@ namespace calravia.TiIntMM.Managers
             if (ex is BTException)
             {
                 MessageBox.Show(_mainForm,
-                    Exceptions.ErrorCodesManager.GetErrorMessage(ex as BTException, GenericUtility.RM),
+                    ErrorCodesManager.GetErrorMessage(ex as BTException, GenericUtility.RM),
                     GenericUtility.RM.GetString("error"),
                     MessageBoxButtons.OK,
                     MessageBoxIcon.Error);

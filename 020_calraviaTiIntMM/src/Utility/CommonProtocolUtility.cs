@@ -1,6 +1,3 @@
-using calravia.common.GestIR;
-using calravia.common.GestIRLib.IRService;
-
 namespace calravia.TiIntMM.Utility
 {
 	/// <summary>

@@ -224,8 +224,8 @@ namespace calravia.common.GeneralParameters.src.Gui.PropGrid
         #region MANAGEMENT OF SPECIFIC TYPE
 
         /// <summary>
-        /// Values are exchanged as a list: the current value goes in as element 0, and element 0 is
-        /// written back only on RESP_OK. Any other response leaves both the value and the modified
+        /// Values are exchanged as XML (list plug-ins) or as a list: the current value goes in as
+        /// element 0, and element 0 is written back only on RESP_OK. Any other response leaves both the value and the modified
         /// state unchanged.
         /// </summary>
         private void ShowPluginDialog(PropertyButtonClickedEventArgs e, Parameter p)
@@ -236,11 +236,14 @@ namespace calravia.common.GeneralParameters.src.Gui.PropGrid
             {
                 System.Collections.ArrayList s = new System.Collections.ArrayList();
                 s.Add(e.PropertyEnum.Property.Value.GetValue());
-                plugin.SetValues(s);
+                // The list plug-ins exchange their value as XML; the others refuse XML and take the list.
+                bool xmlData = true;
+                try { plugin.SetXmlData(Convert.ToString(s[0])); }
+                catch (Exception) { xmlData = false; plugin.SetValues(s); }
                 plugin.Show();
                 if (plugin.GetResponse() == Response.RESP_OK)
                 {
-                    e.PropertyEnum.Property.Value.SetValue(plugin.GetValues()[0]);
+                    e.PropertyEnum.Property.Value.SetValue(xmlData ? plugin.GetXmlData() : plugin.GetValues()[0]);
                     SetModified();
                 }
             }

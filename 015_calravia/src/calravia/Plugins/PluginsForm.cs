@@ -139,6 +139,8 @@ namespace calravia.Plugins
 
         protected override void Dispose(bool disposing)
         {
+            // Under Mono a modal dialog disposed by its own button leaves its owner disabled.
+            if (disposing && this.Modal && this.Visible) this.Close();
             PluginsUtility.RestoreForm(this, _previousForm);
             base.Dispose(disposing);
         }

@@ -335,6 +335,23 @@ namespace calravia.Plugins.ListOfMultimediaSources {
             }
         }		
 
+		/// <summary>
+		/// Appends the drop-down row labelled by the resource key (its comment is key + "Desc") with
+		/// the next id, showing the first of its two values (OnDisplayedValuesNeeded) when
+		/// isFirstValue, else the second; enabled tells whether the user may change it.
+		/// </summary>
+		private void PrintCombo(PropertyEnumerator parent, string key, bool isFirstValue, bool enabled) {
+
+			int id = this.Id++;
+			string value = ListOfMultimediaSourcesUtility.RM.GetString(isFirstValue ? "monocanal" : "multicanal");
+			PropertyEnumerator combo = base.AppendManagedProperty(parent, id, ListOfMultimediaSourcesUtility.RM.GetString(key), typeof(string),
+																  value, ListOfMultimediaSourcesUtility.RM.GetString(key + "Desc"));
+			combo.Property.Tag = "OK";
+			combo.Property.Feel = base.GetRegisteredFeel("list");
+			base.EnableProperty(combo, enabled);
+
+		}
+
 		public override void Populate(string label, ArrayList tmpPluginsItemList, int focusIndex, bool isMultiple) {
 			this.Populate(label, tmpPluginsItemList, focusIndex);
 		}

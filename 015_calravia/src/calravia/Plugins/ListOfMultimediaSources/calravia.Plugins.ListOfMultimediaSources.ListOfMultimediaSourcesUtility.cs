@@ -1,6 +1,5 @@
 using calravia;
 using calravia.common.ResManager;
-using calravia.Common.Events;
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,0 +1,106 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.IO;
+using System.Windows.Forms;
+using calravia.btgui;
+using calravia.btgui.DataAccessLayer;
+using Xunit;
+
+namespace calravia.btgui.Tests
+{
+    public class BTGUITests : IDisposable
+    {
+        private const string Conf = "<configuratore><setup><ir><IRSeq id=\"1\" name=\"Accendi TV\" /></ir></setup></configuratore>";
+
+        private readonly string _root = Path.Combine(Path.GetTempPath(), "btgui-" + Guid.NewGuid().ToString("N"));
+        private readonly Form _form = new Form();
+
+        public BTGUITests()
+        {
+            Directory.CreateDirectory(_root);
+            string shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppResources");
+            foreach (string file in Directory.GetFiles(shipped))
+                File.Copy(file, Path.Combine(_root, Path.GetFileName(file)));
+            File.WriteAllText(Path.Combine(_root, "conf.xml"), Conf);
+        }
+
+        public void Dispose()
+        {
+            _form.Dispose();
+            Directory.Delete(_root, true);
+        }
+
+        private BTGUI Open(bool irPresent)
+        {
+            BTGUI gui = new BTGUI();
+            _form.Controls.Clear();
+            _form.Controls.Add(gui);
+            _form.Show();
+            Hashtable ht = new Hashtable();
+            if (irPresent)
+                ht.Add("irPresent", true);
+            gui.Init(null, Path.Combine(_root, "btgui.config.xml"), Path.Combine(_root, "conf.xml"), Path.Combine(_root, "gui.xml"),
+                Path.Combine(_root, "navigation.xml"), _root, _root, "it", -1, true, "default", 0, _root, ht);
+            gui.InitProject();
+            return gui;
+        }
+
+        private static T Find<T>(Control parent, string name) where T : Control
+        {
+            return (T)parent.Controls.Find(name, true)[0];
+        }
+
+        [Fact]
+        public void EditIsReportedSavedAndReadOnReopen()
+        {
+            BTGUI gui = Open(true);
+            TreeView tree = Find<TreeView>(gui, "treeViewGui");
+            int modified = 0;
+            gui.ProjectModified += (s, source, args, check) => modified++;
+
+            tree.SelectedNode = tree.Nodes[0];
+            Find<Button>(gui, "buttonAddItem").PerformClick();
+            Find<TextBox>(gui, "textBoxName").Text = "TV sala";
+            Find<ComboBox>(gui, "comboBoxType").SelectedIndex = 3;
+            Find<ComboBox>(gui, "comboBoxSeq").SelectedIndex = 1;
+            Assert.Equal(4, modified);
+            List<string> errors;
+            Assert.True(gui.IsProjectValid(out errors));
+            gui.SaveConf();
+            gui.UnInit();
+
+            gui = Open(true);
+            tree = Find<TreeView>(gui, "treeViewGui");
+            Assert.Equal("TV sala", tree.Nodes[0].Nodes[0].Text);
+            Assert.True(GenericConfXMLReader.IsIRSequenceUsed(Path.Combine(_root, "gui.xml"), "1"));
+        }
+
+        [Theory]
+        [InlineData("irSequence", "1", true, true)]
+        [InlineData("irSequence", "2", true, false)]
+        [InlineData("irSequence", "", true, false)]
+        [InlineData("irSequence", "1", false, false)]
+        [InlineData("dimmer", "", true, false)]
+        public void ItemBoundToMissingSequenceOrTypeMakesProjectInvalid(string type, string seq, bool irPresent, bool valid)
+        {
+            File.WriteAllText(Path.Combine(_root, "gui.xml"),
+                "<gui><page name=\"Home\"><item name=\"Luce\" type=\"light\" /><item name=\"TV\" type=\"" + type + "\" seq=\"" + seq + "\" /></page></gui>");
+            BTGUI gui = Open(irPresent);
+
+            List<string> errors;
+            Assert.Equal(valid, gui.IsProjectValid(out errors));
+            Assert.Equal(valid ? 0 : 1, errors.Count);
+        }
+
+        [Theory]
+        [InlineData("3", true)]
+        [InlineData("4", false)]
+        public void IsIRSequenceUsedReadsTheGivenFile(string id, bool used)
+        {
+            string path = Path.Combine(_root, "gui.xml");
+            File.WriteAllText(path, "<gui><page name=\"A\"><item name=\"TV\" type=\"irSequence\" seq=\"3\" /></page></gui>");
+            Assert.Equal(used, GenericConfXMLReader.IsIRSequenceUsed(path, id));
+        }
+    }
+}
