@@ -8,15 +8,15 @@ Public Class frmMain
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        GestIRLib.OperatingMode = GestIRlib.frmMain.enModeType.AppFromFile
+        GestIRLib.OperatingMode = Global.GestIRlib.frmMain.enModeType.AppFromFile
         ' These flags are set by the Startup handler, which runs before this main form is created.
         GestIRLib.Log = My.MyApplication.glLog
         GestIRLib.NoCheck = My.MyApplication.glNoCheck
         GestIRLib.NoCheckPlus = My.MyApplication.glNoCheckPlus
         GestIRLib.DebugMode = My.MyApplication.glDebugMode
-        GestIRLib.Brand = GestIRlib.frmMain.enBrand.WSTLBR
+        GestIRLib.Brand = Global.GestIRlib.frmMain.enBrand.WSTLBR
         ' The firmware updater is expected in the same folder as this executable.
-        GestIRLib.FullPathUPDFrw = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location) & "\UpdFrwStereoCtrl.exe"
+        GestIRLib.FullPathUPDFrw = IO.Path.Combine(IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location), "UpdFrwStereoCtrl.exe")
         Me.Text = "TiStereoControl " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor
     End Sub
 
@@ -57,6 +57,9 @@ Public Class frmMain
         ' The form is hidden while the firmware update runs and shown again when it ends.
         If Action = True Then
             Me.Visible = False
+            ' Mono hands the hide to the display only while messages are processed, and the
+            ' library blocks until the updater exits.
+            Application.DoEvents()
         Else
             Me.Visible = True
         End If

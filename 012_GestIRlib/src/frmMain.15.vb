@@ -203,6 +203,19 @@ Partial Public Class frmMain
         mvar_Brand = enBrand.BrandCalravia
         ' Aggiungere il codice di inizializzazione dopo la chiamata a InitializeComponent()
 
+        ' Mono's TreeNode keeps neither Name nor child nodes through the resources: the stereo
+        ' tree's nodes get the names the code selects them by (ON, OFF, then each source with its
+        ' command and cycle events).
+        Dim lcNodeNames() As String = {"NON", "NOFF", "NSOURCE1", "NSOURCE2", "NSOURCE3", "NSOURCE4"}
+        For i As Integer = 0 To Math.Min(TWStereo.Nodes.Count, lcNodeNames.Length) - 1
+            TWStereo.Nodes(i).Name = lcNodeNames(i)
+            If i >= 2 Then
+                TWStereo.Nodes(i).Nodes.Clear()
+                TWStereo.Nodes(i).Nodes.Add("NCOMMAND" & (i - 1), My.Resources.EVENT_COMMAND)
+                TWStereo.Nodes(i).Nodes.Add("NCYCLE" & (i - 1), My.Resources.EVENT_CYCLE)
+            End If
+        Next
+
     End Sub
 
 End Class

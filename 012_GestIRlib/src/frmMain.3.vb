@@ -101,7 +101,7 @@ Partial Public Class frmMain
     Private Sub comport1_ControlValueChanged(ByVal sender As System.Object, ByVal e As Janus.Windows.UI.CommandBars.CommandEventArgs) Handles comport1.ControlValueChanged
         ' The chosen port number is saved at once, so it is kept for the next session.
         glCommPort = CInt(e.Command.ControlValue)
-        WriteKeyConfig("Comport", CStr(glCommPort))
+        WriteKeyConfig("ComPort", CStr(glCommPort))
     End Sub
 #End Region
 #Region "File Operation"

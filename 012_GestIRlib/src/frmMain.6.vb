@@ -501,4 +501,17 @@ END_FUNC:
     Public Sub GetIrCommandSelected()
         ExportDataCommand()
     End Sub
+    ''' <summary>
+    ''' Makes the given commands (a host's, as GetIrCommandSelected handed them) the selection:
+    ''' the catalogue's own commands among them are checked, the others kept as imported.
+    ''' </summary>
+    Public Sub SetIrCommandSelected(ByVal IRCmdCollection As Collection)
+        SelecteD_COMMANDTableAdapter.DeleteALL()
+        AnA_COMMANDTableAdapter.UpdateDeselectAll(False)
+        For Each Irc As IRCommand In IRCmdCollection
+            SelecteD_COMMANDTableAdapter.InsertImportData(Irc.CLID, Irc.Name, Irc.Model, Irc.Brand, Irc.Typology, Irc.Herader, Irc.Data, Irc.Freq, Irc.Duty, False)
+        Next
+        AnA_COMMANDTableAdapter.Select4Import(True)
+        SelecteD_COMMANDTableAdapter.Fill(Me.TiTotalIRDataSet.SELECTED_COMMAND)
+    End Sub
 End Class

@@ -228,6 +228,7 @@ namespace calravia.TiIntMM
 		{
 			// ResizeEnd fires once when a user resize finishes, so the update runs once per resize
 			// rather than on every size step.
+			this.btgui1 = this.tabPageBTGUI.Controls["btgui1"] as calravia.btgui.BTGUI;
 			if (this.btgui1 != null)
 			{
 				this.btgui1.UpdateSize();

@@ -235,9 +235,10 @@ namespace GestIR
             byte[] par = ParData as byte[];
             enAnswer answer = SimulatedLearner.Check(par, RowData as byte[], out key);
             if (answer == enAnswer.AnsComplete)
+            {
                 memSeq[SeqKey(NBlock, NSeq, NCommand)] = (byte[])par.Clone();
-            if (answer == enAnswer.AnsComplete)
                 memKeys[SeqKey(NBlock, NSeq, NCommand)] = key;
+            }
             return answer;
         }
 

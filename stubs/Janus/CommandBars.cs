@@ -83,7 +83,7 @@ namespace Janus.Windows.UI.CommandBars
         public int ImageIndex { get { return imageIndex; } set { imageIndex = value; Changed(false); } }
         public InheritableBoolean Enabled { get { return enabled; } set { enabled = value; Changed(false); } }
         public InheritableBoolean Visible { get { return visible; } set { visible = value; Changed(false); } }
-        public InheritableBoolean Checked { get { return isChecked; } set { isChecked = value; Changed(false); } }
+        public InheritableBoolean Checked { get { return IsChecked ? InheritableBoolean.True : InheritableBoolean.False; } set { isChecked = value; Changed(false); } }
 
         /// <summary>The control of a combo box command (a UIComboBox), created on first use.</summary>
         public object Control

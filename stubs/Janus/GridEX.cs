@@ -244,7 +244,10 @@ namespace Janus.Windows.GridEX
                 SetCurrent(i >= 0 ? i : Math.Max(0, Math.Min(index, rows.Count - 1)));
             }
             finally { loading = false; }
-            base.OnSelectionChanged(EventArgs.Empty);
+            // A reload that keeps the current data row (e.g. a child table filled by the
+            // SelectionChanged handler itself) is no selection change.
+            if (current == null || CurrentRow?.DataRow != current)
+                base.OnSelectionChanged(EventArgs.Empty);
         }
 
         /// <summary>The data relation a child table names (by relation name, or else by child table name).</summary>

@@ -16,35 +16,46 @@ Public Class DeviceJobsTests
     End Sub
 
     ''' <summary>
-    ''' Shows frmMain as 010 does, adds a type and brand and learns one remote with the command
-    ''' POWER through the wizard; returns the host form (frmMain is its only control).
+    ''' frmMain loaded as 010 loads it, a type and brand added, and one remote learned with the
+    ''' command POWER through the wizard (GoACQ); disposing it takes the rows out again.
     ''' </summary>
-    Private Shared Function LearnRemote(ByRef idRemote As Guid) As Form
-        Dim host As New Form
-        Dim main As New frmMain
-        main.OperatingMode = frmMain.enModeType.Test
-        host.Controls.Add(main)
-        Using New UserRobot(Sub(f) f.Close())
-            host.Show()
-        End Using
-        Dim types As New ANA_TYPE_DEVICETableAdapter With {.Connection = ModGen.glCNN}
-        Dim brands As New ANA_BRANDTableAdapter With {.Connection = ModGen.glCNN}
-        Dim idType = Guid.NewGuid, idBrand = Guid.NewGuid
-        types.Insert(idType, "TV " & idType.ToString)
-        brands.Insert(idBrand, "Acme", idType)
-        ModGen.glID_BRAND = idBrand
-        Dim model As String = "RC " & idBrand.ToString
+    Private NotInheritable Class LearnedRemote
+        Implements IDisposable
 
-        Using New UserRobot(Sub(f) PlayAcquisition(DirectCast(f, frmACQ), model))
-            UserRobot.Invoke(main, "GoACQ", False)
-        End Using
-        Dim remotes As New ANA_REMOTE_COMMANDTableAdapter With {.Connection = ModGen.glCNN}
-        Dim table As New TiTotalIRDataSet.ANA_REMOTE_COMMANDDataTable
-        remotes.FillByID_BRAND(table, idBrand)
-        Assert.Equal(1, table.Count)
-        idRemote = table(0).ID_REMOTE_COMMAND
-        Return host
-    End Function
+        Public ReadOnly Main As New frmMain
+        Public ReadOnly IdRemote As Guid
+        Private ReadOnly _host As New Form
+        Private ReadOnly _idType As Guid = Guid.NewGuid
+        Private ReadOnly _idBrand As Guid = Guid.NewGuid
+
+        Public Sub New()
+            Main.OperatingMode = frmMain.enModeType.Test
+            _host.Controls.Add(Main)
+            ' Loaded as the host's Show loads it, without creating the window.
+            Using New UserRobot(Sub(f) f.Close())
+                UserRobot.Invoke(Main, "main_Load", Main, EventArgs.Empty)
+            End Using
+            Call New ANA_TYPE_DEVICETableAdapter With {.Connection = ModGen.glCNN}.Insert(_idType, "TV " & _idType.ToString)
+            Call New ANA_BRANDTableAdapter With {.Connection = ModGen.glCNN}.Insert(_idBrand, "Acme", _idType)
+            ModGen.glID_BRAND = _idBrand
+            Dim model As String = "RC " & _idBrand.ToString
+            Using New UserRobot(Sub(f) PlayAcquisition(DirectCast(f, frmACQ), model))
+                UserRobot.Invoke(Main, "GoACQ", False)
+            End Using
+            Dim table As New TiTotalIRDataSet.ANA_REMOTE_COMMANDDataTable
+            Call New ANA_REMOTE_COMMANDTableAdapter With {.Connection = ModGen.glCNN}.FillByID_BRAND(table, _idBrand)
+            Assert.Equal(1, table.Count)
+            IdRemote = table(0).ID_REMOTE_COMMAND
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Call New ANA_COMMANDTableAdapter With {.Connection = ModGen.glCNN}.Delete4RemoteCommand(IdRemote)
+            Call New ANA_REMOTE_COMMANDTableAdapter With {.Connection = ModGen.glCNN}.Delete4RemoteCommand(IdRemote)
+            Call New ANA_BRANDTableAdapter With {.Connection = ModGen.glCNN}.Delete4Brand(_idBrand)
+            Call New ANA_TYPE_DEVICETableAdapter With {.Connection = ModGen.glCNN}.Delete4TypeDevice(_idType)
+            _host.Dispose()
+        End Sub
+    End Class
 
     ''' <summary>The user in the acquisition wizard: model, description, carrier, then POWER.</summary>
     Private Shared Sub PlayAcquisition(ByVal acq As frmACQ, ByVal model As String)
@@ -65,13 +76,13 @@ Public Class DeviceJobsTests
     End Sub
 
     ''' <summary>
-    ''' TRY on the command grid's current row; returns what frmTest shows once it has sent.
+    ''' The user picks the remote and its command and presses TRY; returns what frmTest shows once
+    ''' it has sent.
     ''' </summary>
-    Private Shared Function TryCommand(ByVal host As Form, ByVal idRemote As Guid) As String
-        Dim main As frmMain = DirectCast(host.Controls(0), frmMain)
+    Private Shared Function TryCommand(ByVal main As frmMain) As String
         Dim shown As String = Nothing
         Dim grid As GridEX = DirectCast(UserRobot.Member(main, "grdCommand"), GridEX)
-        UserRobot.Invoke(main, "LoadCommand", idRemote)
+        DirectCast(UserRobot.Member(main, "grdRemoteCommand"), GridEX).Row = 0
         grid.Row = 0
         Using New UserRobot(Sub(f)
                                 shown = UserRobot.Ctl(f, "lblResult").Text
@@ -88,12 +99,9 @@ Public Class DeviceJobsTests
     ''' </summary>
     <Fact>
     Public Sub Acquire_StoresCommandWithFrequencyAndDuty()
-        Dim idRemote As Guid
-        Dim host As Form = LearnRemote(idRemote)
-        Try
-            Dim commands As New ANA_COMMANDTableAdapter With {.Connection = ModGen.glCNN}
+        Using learned As New LearnedRemote
             Dim table As New TiTotalIRDataSet.ANA_COMMANDDataTable
-            commands.FillByID_REMOTE_COMMAND(table, idRemote)
+            Call New ANA_COMMANDTableAdapter With {.Connection = ModGen.glCNN}.FillByID_REMOTE_COMMAND(table, learned.IdRemote)
             Assert.Equal(1, table.Count)
             Assert.Equal("POWER", table(0).DESCRI)
             Dim param() As Byte = table(0).PARAM_DATA
@@ -101,24 +109,18 @@ Public Class DeviceJobsTests
             Assert.Equal(CInt(param(12)), table(0).FREQUENCY)
             Assert.Equal(CInt(param(13)), table(0).DUTY)
             Dim remotes As New ANA_REMOTE_COMMANDTableAdapter With {.Connection = ModGen.glCNN}
-            Assert.Equal(CInt(param(12)), CInt(remotes.GetFreq(idRemote)))
-            Assert.Equal(CInt(param(13)), CInt(remotes.GetDuty(idRemote)))
-        Finally
-            host.Dispose()
-        End Try
+            Assert.Equal(CInt(param(12)), CInt(remotes.GetFreq(learned.IdRemote)))
+            Assert.Equal(CInt(param(13)), CInt(remotes.GetDuty(learned.IdRemote)))
+        End Using
     End Sub
 
     ''' <summary>TRY sends the stored command; the device answers complete.</summary>
     <Fact>
     Public Sub Try_SendsStoredCommand_AnsweredComplete()
-        Dim idRemote As Guid
-        Dim host As Form = LearnRemote(idRemote)
-        Try
-            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), TryCommand(host, idRemote))
+        Using learned As New LearnedRemote
+            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), TryCommand(learned.Main))
             Assert.Equal("POWER", ModGen.IRManager.LastSent)
-        Finally
-            host.Dispose()
-        End Try
+        End Using
     End Sub
 
     ''' <summary>
@@ -126,15 +128,11 @@ Public Class DeviceJobsTests
     ''' </summary>
     <Fact>
     Public Sub Try_PortClosed_ShowsPortError()
-        Dim idRemote As Guid
-        Dim host As Form = LearnRemote(idRemote)
-        Try
+        Using learned As New LearnedRemote
             Environment.SetEnvironmentVariable("GESTIR_SIM_COMPORT", CStr(ModGen.glCommPort + 1))
-            Dim shown As String = TryCommand(host, idRemote)
-            Assert.Equal(CStr(UserRobot.Member(GetType(ModGen).Assembly.GetType("GestIRlib.My.Resources.Resources"), "NOTOPENPORT")), shown)
-        Finally
-            host.Dispose()
-        End Try
+            Dim notOpen As Object = UserRobot.Member(GetType(ModGen).Assembly.GetType("GestIRlib.My.Resources.Resources"), "NOTOPENPORT")
+            Assert.Equal(CStr(notOpen), TryCommand(learned.Main))
+        End Using
     End Sub
 
 End Class

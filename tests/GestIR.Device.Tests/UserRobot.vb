@@ -25,7 +25,6 @@ Friend NotInheritable Class UserRobot
                 Return
             End If
         Next
-        If Environment.GetEnvironmentVariable("ROBOT_DEBUG") <> "" Then Console.WriteLine("tick " & _busy & " " & String.Join(",", forms.Select(Function(x) x.GetType().Name & ":" & x.Modal & ":" & x.Visible & ":" & x.Text)))
         If _busy Then Return
         For i As Integer = forms.Count - 1 To 0 Step -1
             If forms(i).Modal AndAlso forms(i).Visible Then

@@ -8,6 +8,33 @@ Imports GestIRlib.TiTotalIRDataSetTableAdapters
 Public Class FormsTests
 
     ''' <summary>
+    ''' Start as 010 hosts the library (Test mode): the working catalogue is made from the shipped
+    ''' template, signed by the library and bound to the grids, with no error shown.
+    ''' </summary>
+    <Fact>
+    Public Sub Start_OpensWorkingCatalogueFromTemplate()
+        Dim host As New System.Windows.Forms.Form
+        Dim main As New frmMain
+        main.OperatingMode = frmMain.enModeType.Test
+        main.Dock = System.Windows.Forms.DockStyle.Fill
+        host.Controls.Add(main)
+        Using closer As New DialogCloser(host)
+            host.Show()
+            Assert.Empty(closer.Shown)
+        End Using
+        Try
+            Assert.True(File.Exists(ModGen.glFileWork))
+            Assert.Equal("GestIR.mdb", Path.GetFileName(ModGen.glFileWork))
+            Assert.Equal(ConnectionState.Open, ModGen.glCNN.State)
+            Dim signature As New ANA_DBTableAdapter With {.Connection = ModGen.glCNN}
+            Assert.Equal("GestIRlib", signature.GetData()(0).KEY)
+        Finally
+            host.Close()
+            host.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' frmNew (new brand): a name that the type already holds is refused with a warning and
     ''' nothing is written; another name is inserted and closes the dialog.
     ''' </summary>

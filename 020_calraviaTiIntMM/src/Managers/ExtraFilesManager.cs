@@ -14,7 +14,7 @@ namespace calravia.TiIntMM.Managers
     /// </summary>
     public class ExtraFilesManager
     {
-        private const String EXTRA_FILE_PWD = "EXTRA_FILE_PASSWORD";
+        private const String EXTRA_FILE_PWD = "<EXTRA_FILES_PASSWORD>";
 
         public static List<BTFileInfo> ExtraFilesForUpload = new List<BTFileInfo>();
 

@@ -1,14 +1,99 @@
+using System;
+using System.IO;
 using System.Windows.Forms;
+using System.Collections.Generic;
+using calravia.common.GeneralParameters.Gui;
+using calravia.common.ResManager;
+using calravia.TiIntMM.Utility;
 
 namespace calravia.TiIntMM.Managers
 {
     /// <summary>
-    /// Manager of the device configuration (genpars.xml) step (minimal, see StepManager).
+    /// Hosts the device configuration editor (BTGeneralParameters) inside the given parent: the
+    /// parameters declared in genpars.xml, their values in the project's conf.xml, both read from
+    /// the system folder. Forwards the editor's modified event.
     /// </summary>
-    class GenParsManager : StepManager
+    class GenParsManager : IBTComponentManager
     {
-        public GenParsManager(Control parentControl) : base(parentControl)
+        private Control _parentControl;
+
+        private BTGeneralParameters _genPars;
+
+        // true from an edit until the values are written to conf.xml
+        private bool _modified;
+
+        public event ProjectModifiedEventHandler ProjectModified;
+
+        public GenParsManager(Control parentControl)
         {
+            this._parentControl = parentControl;
+        }
+
+        public void Reset()
+        {
+        }
+
+        public void Init()
+        {
+            string systemFolder = AppFolderManager.GetFolder(FolderType.systemFolder);
+
+            _genPars = new BTGeneralParameters();
+            _genPars.Dock = DockStyle.Fill;
+            _genPars.Name = "genPars";
+            _parentControl.Controls.Add(_genPars);
+
+            _genPars.InitComponent(LanguageManager.InitLanguage(GenericUtility.Lang, typeof(BTGeneralParameters).Assembly, null),
+                Path.Combine(systemFolder, TiIntMMHelper.GenParsConfigFilename),
+                Path.Combine(systemFolder, TiIntMMHelper.ConfFileName),
+                GenericUtility.Lang, GenericUtility.TextID, TiIntMMHelper.MyLogger.GetLevel());
+            _modified = false;
+            _genPars.ProjectModified += new calravia.common.GeneralParameters.Gui.PropGrid.Events.ProjectModifiedEventHandler(_genPars_ProjectModified);
+        }
+
+        /// <summary>
+        /// Leaves the step: the edits not yet saved are written to conf.xml, then the editor is
+        /// removed. A second call does nothing.
+        /// </summary>
+        public void UnInit()
+        {
+            if (_genPars == null)
+                return;
+            if (_modified)
+                SaveConf();
+            _genPars.ProjectModified -= new calravia.common.GeneralParameters.Gui.PropGrid.Events.ProjectModifiedEventHandler(_genPars_ProjectModified);
+            _parentControl.Controls.Remove(_genPars);
+            _genPars.UnInit();
+            _genPars.Dispose();
+            _genPars = null;
+        }
+
+        public void Dispose()
+        {
+            UnInit();
+        }
+
+        private void _genPars_ProjectModified(object sender, object args)
+        {
+            _modified = true;
+            if (ProjectModified != null)
+                ProjectModified(sender, args);
+        }
+
+        /// <summary>
+        /// Writes the parameter values to the project's conf.xml. Init must have run first.
+        /// </summary>
+        public void SaveConf()
+        {
+            _genPars.Save();
+            _modified = false;
+        }
+
+        /// <summary>
+        /// Every parameter checked, no message shown. Init must have run first.
+        /// </summary>
+        public bool IsProjectValid(object sender, out List<String> projectErrors)
+        {
+            return _genPars.IsProjectValid(false, out projectErrors);
         }
     }
 }

@@ -159,20 +159,18 @@ namespace calravia.TiIntMM.Managers
         }
 
         /// <summary>
-        /// Stages a project: the project file (or the uploaded conf.zip) is unzipped into
-        /// destFolder and its configuration read. Nothing current changes until CommitOpen.
+        /// Stages a project: the project file is unzipped into destFolder (an uploaded
+        /// configuration is already there) and its configuration read. Nothing current changes
+        /// until CommitOpen.
         /// </summary>
         public void TryOpen(Operation operation, string destFolder, string srcFilePath)
         {
             _stagedConfManager = null;
             try
             {
-                if (operation == Operation.upload)
-                {
-                    BTUtil.UnzipAll(srcFilePath, "<ZIP_PASSWORD>", destFolder);
-                    BTUtil.SafeDeleteFile(srcFilePath);
-                }
-                else
+                // An upload arrives unzipped: the wizard has extracted conf.zip into destFolder
+                // and deleted it.
+                if (operation != Operation.upload)
                     BTUtil.UnzipAll(srcFilePath, string.Empty, destFolder);
             }
             catch (Exception)

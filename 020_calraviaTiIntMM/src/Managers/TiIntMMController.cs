@@ -621,9 +621,8 @@ namespace calravia.TiIntMM.Managers
                 // false.
                 if (!_operationCompletedOk) return;
  
-                // conf.zip is read from the temporary folder, which is the same folder that toDir
-                // names. TryOpen therefore works on the archive the wizard has just received
-                // there.
+                // The wizard has unzipped the received conf.zip into the temporary folder, which is
+                // the folder toDir names, and deleted it. TryOpen reads the configuration there.
                 _prjManager.TryOpen(ProjectFileManager.Operation.upload, AppFolderManager.GetFolder(toDir), Path.Combine(AppFolderManager.GetFolder(FolderType.temporaryFolder), "conf.zip"));
 
                 // operation cancelled by user in NewProject Form
@@ -885,7 +884,7 @@ namespace calravia.TiIntMM.Managers
                 AppFolderManager.GetFolder(FolderType.temporaryFolder),
                 AppFolderManager.GetFolder(FolderType.servicePackFolder),
                 "1", //address
-                "calravia", //impianto
+                "<ZIP_PASSWORD>", //confPwd: the wizard unzips the uploaded conf.zip with it
                 "3465", //vid_IP
                 "3465", //pid_IP
                 "34", //vid_USB

@@ -262,9 +262,9 @@ namespace calravia.TiIntMM.IRManagement.GUI
             {
                 OpenParser openParser = new OpenParser();
                 openParser.Parse(_currentScenario.Open);
-                // An AUTOMATION WHO maps to the scenario type. Every other WHO is treated as
+                // A SCENARIOS WHO maps to the scenario type. Every other WHO is treated as
                 // scheduled.
-                if (openParser.GetWHO() == OpenParser.WHO.AUTOMATION)
+                if (openParser.GetWHO() == OpenParser.WHO.SCENARIOS)
                 {
                     _irType = IRType.scenario;
                     comboBoxType.SelectedIndex = 0;

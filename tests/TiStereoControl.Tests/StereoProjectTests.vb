@@ -1,0 +1,199 @@
+Imports GestIRlib
+
+''' <summary>
+''' The stereo-project jobs of the catalogue library as TiStereoControl (006) runs them: its main
+''' form hosting frmMain in AppFromFile mode, commands learned on the simulated IR device.
+''' </summary>
+Public Class StereoProjectTests
+
+    Public Sub New()
+        Environment.SetEnvironmentVariable("GESTIR_SIM_TICKMS", "1")
+        Environment.SetEnvironmentVariable("GESTIR_SIM_COMPORT", Nothing)
+    End Sub
+
+    ''' <summary>Shows 006's main form; returns the library control it hosts.</summary>
+    Private Shared Function Start(ByRef host As TiStereoControl.frmMain) As GestIRlib.frmMain
+        host = New TiStereoControl.frmMain
+        Using New User(DialogResult.OK)
+            host.Show()
+            Application.DoEvents()
+        End Using
+        Return host.GestIRLib
+    End Function
+
+    ''' <summary>
+    ''' Puts a command learned from the simulated remote in a slot, as UpdateStereoCommand does
+    ''' with a catalogue command.
+    ''' </summary>
+    Private Shared Sub Learn(ByVal slot As cCommandStereo, ByVal key As String)
+        Dim ir As GestIR.IRManager = ModGen.IRManager
+        Environment.SetEnvironmentVariable("GESTIR_SIM_KEYS", key)
+        Dim par As Array = Nothing, raw As Array = Nothing, parOut As Array = Nothing, dataOut As Array = Nothing
+        ir.ComPort = 1
+        Assert.True(ir.OpenComm())
+        ir.ReqSignalMem()
+        ir.ReqSignalDlbMem()
+        ir.ReqAskPar(par)
+        ir.ReqAskData(raw)
+        Assert.Equal(GestIR.enAnswer.AnsComplete, ir.MakeMap(par, raw, parOut, dataOut))
+        ir.CloseComm()
+        slot.CLSID = Guid.NewGuid
+        slot.Tipo = "Stereo"
+        slot.Marca = "Acme"
+        slot.Modello = "RC-" & key
+        slot.Comando = key
+        slot.Descrizione = key & " key"
+        slot.ParamData = DirectCast(parOut, Byte())
+        slot.RowData = DirectCast(dataOut, Byte())
+        slot.Freq = slot.ParamData(12)
+        slot.Duty = slot.ParamData(13)
+        slot.Potenza = 7
+        slot.Delay = 1
+        slot.Valid = True
+    End Sub
+
+    ''' <summary>A string of the library's table (My.Resources of 012).</summary>
+    Private Shared Function Text(ByVal main As GestIRlib.frmMain, ByVal name As String) As String
+        Return New Resources.ResourceManager("GestIRlib.Resources", main.GetType().Assembly).GetString(name)
+    End Function
+
+    ''' <summary>A project with commands in the ON event and in source 2's events.</summary>
+    Private Shared Sub MakeProject(ByVal main As GestIRlib.frmMain)
+        ModGen.glStereoCommand = New cStereoCommand
+        With ModGen.glStereoCommand
+            .Sorgente2.Descrizione = "DVD"
+            Learn(.Evento_ON.evCommand1, "POWER")
+            Learn(.Evento_ON.evCommand2, "VOL_UP")
+            Learn(.Sorgente2.CommandEvent.evCommand1, "PLAY")
+            Learn(.Sorgente2.CycleEvent.evCommand3, "NEXT")
+        End With
+        User.Invoke(main, "GetSteroCommandNumber")
+    End Sub
+
+    ''' <summary>Every source description and the 40 command slots, as text.</summary>
+    Private Shared Function Snapshot(ByVal main As GestIRlib.frmMain) As List(Of String)
+        Dim g = ModGen.glStereoCommand
+        Dim lines As New List(Of String) From {g.Sorgente1.Descrizione, g.Sorgente2.Descrizione, g.Sorgente3.Descrizione, g.Sorgente4.Descrizione}
+        For i As Integer = 1 To 40
+            Dim c As cCommandStereo = User.Invoke(main, "getCommandStereo", i)
+            If c.Valid Then
+                lines.Add(String.Join("|", i, c.CLSID, c.Ordine, c.Tipo, c.Marca, c.Modello, c.Comando, c.Descrizione, c.Freq, c.Duty,
+                                      Convert.ToBase64String(c.ParamData), Convert.ToBase64String(c.RowData), c.Potenza, c.Delay))
+            Else
+                lines.Add(i & "|" & c.Ordine)
+            End If
+        Next
+        Return lines
+    End Function
+
+    ''' <summary>
+    ''' Save (MakeXMLPrjStereo) then open (ReadXMLPrjStereo) of a stereo project gives back the
+    ''' same sources, commands and events, the Base64 parameter and raw data included.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedProject_OpensWithSameSourcesCommandsAndEvents()
+        Dim host As TiStereoControl.frmMain = Nothing
+        Dim main As GestIRlib.frmMain = Start(host)
+        Dim file As String = Path.Combine(Path.GetTempPath(), "stereo_" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            MakeProject(main)
+            Dim saved As List(Of String) = Snapshot(main)
+            User.Invoke(main, "MakeXMLPrjStereo", file)
+            Assert.Contains("<Param_Data>" & Convert.ToBase64String(ModGen.glStereoCommand.Evento_ON.evCommand1.ParamData) & "</Param_Data>", IO.File.ReadAllText(file))
+
+            ModGen.glStereoCommand = New cStereoCommand
+            Assert.True(CBool(User.Invoke(main, "ReadXMLPrjStereo", file)))
+            Assert.Equal(saved, Snapshot(main))
+        Finally
+            IO.File.Delete(file)
+            host.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A damaged project file (cut short, without its key, with parameter data that is not
+    ''' Base64) is refused with the open error and the read reports failure.
+    ''' </summary>
+    <Fact>
+    Public Sub DamagedProjectFile_IsRefusedWithItsError()
+        Dim host As TiStereoControl.frmMain = Nothing
+        Dim main As GestIRlib.frmMain = Start(host)
+        Dim file As String = Path.Combine(Path.GetTempPath(), "stereo_" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            MakeProject(main)
+            User.Invoke(main, "MakeXMLPrjStereo", file)
+            Dim good As String = IO.File.ReadAllText(file)
+            Dim param As String = Convert.ToBase64String(ModGen.glStereoCommand.Evento_ON.evCommand1.ParamData)
+            For Each damaged As String In {good.Substring(0, good.Length \ 2),
+                                           good.Replace("<Key>TISTEREOCONTROL</Key>", ""),
+                                           good.Replace(param, "not*base64")}
+                IO.File.WriteAllText(file, damaged, System.Text.Encoding.Unicode)
+                Using user As New User(DialogResult.OK)
+                    Assert.False(CBool(User.Invoke(main, "ReadXMLPrjStereo", file)))
+                    Assert.Single(user.Messages)
+                    Assert.StartsWith(Text(main, "ERROROPENPRJSTREO"), user.Messages(0))
+                End Using
+            Next
+        Finally
+            IO.File.Delete(file)
+            host.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Download to the controller (dwnctrl, Yes): frmTest stores every event's commands in the
+    ''' device, which then plays the ON event and source 2's command event.
+    ''' </summary>
+    <Fact>
+    Public Sub Download_StoresTheEventsInTheController()
+        Dim host As TiStereoControl.frmMain = Nothing
+        Dim main As GestIRlib.frmMain = Start(host)
+        Try
+            MakeProject(main)
+            Dim shown As String = Nothing
+            Using New User(DialogResult.Yes, Sub(f)
+                                                 shown = f.Controls.Find("lblResult", True)(0).Text
+                                                 f.Close()
+                                             End Sub)
+                User.Invoke(main, "dwnctrl_Click", Nothing, Nothing)
+            End Using
+            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), shown)
+
+            Dim ir As GestIR.IRManager = ModGen.IRManager
+            Assert.True(ir.OpenComm())
+            Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(1, 1, 2, 0))
+            Assert.Equal("VOL_UP", ir.LastSent)
+            Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(4, 2, 1, 0))
+            Assert.Equal("PLAY", ir.LastSent)
+            Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(3, 2, 1, 0))
+            Assert.Equal("NEXT", ir.LastSent)
+            ir.CloseComm()
+        Finally
+            host.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>Event test (cmdTestEventi) on the ON event: the device plays its commands.</summary>
+    <Fact>
+    Public Sub EventTest_PlaysTheSelectedEvent()
+        Dim host As TiStereoControl.frmMain = Nothing
+        Dim main As GestIRlib.frmMain = Start(host)
+        Try
+            MakeProject(main)
+            Dim tree As TreeView = main.Controls.Find("TWStereo", True)(0)
+            tree.SelectedNode = tree.Nodes("NON")
+            Dim shown As String = Nothing
+            Using New User(DialogResult.Yes, Sub(f)
+                                                 shown = f.Controls.Find("lblResult", True)(0).Text
+                                                 f.Close()
+                                             End Sub)
+                User.Invoke(main, "cmdTestEventi_Click", Nothing, Nothing)
+            End Using
+            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), shown)
+            Assert.Equal("VOL_UP", ModGen.IRManager.LastSent)
+        Finally
+            host.Dispose()
+        End Try
+    End Sub
+
+End Class
