@@ -19,7 +19,7 @@ namespace calravia.btgui.Tests
         public BTGUITests()
         {
             Directory.CreateDirectory(_root);
-            string shipped = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppResources");
+            string shipped = Path.Combine(Path.GetDirectoryName(typeof(BTGUITests).Assembly.Location), "AppResources");
             foreach (string file in Directory.GetFiles(shipped))
                 File.Copy(file, Path.Combine(_root, Path.GetFileName(file)));
             File.WriteAllText(Path.Combine(_root, "conf.xml"), Conf);

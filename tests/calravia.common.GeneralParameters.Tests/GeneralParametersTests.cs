@@ -42,7 +42,7 @@ namespace calravia.common.GeneralParameters.Tests
         private string Genpars(Action<XmlDocument> edit = null)
         {
             XmlDocument doc = new XmlDocument();
-            doc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "genpars.xml"));
+            doc.Load(Path.Combine(Path.GetDirectoryName(typeof(GeneralParametersTests).Assembly.Location), "genpars.xml"));
             foreach (XmlNode p in doc.SelectNodes("/*/parameters/parameter[@type='plugin' and @plugin!='IPAddress']"))
                 p.ParentNode.RemoveChild(p);
             edit?.Invoke(doc);

@@ -59,7 +59,7 @@ namespace calravia.common.GeneralParameters.Model
             string file = plugin.Assembly;
             if (!Path.IsPathRooted(file))
             {
-                file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file);
+                file = Path.Combine(Path.GetDirectoryName(typeof(PluginManager).Assembly.Location), file);
             }
             if (!File.Exists(file))
             {

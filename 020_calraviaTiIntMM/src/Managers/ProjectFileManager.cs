@@ -108,7 +108,7 @@ namespace calravia.TiIntMM.Managers
         /// </summary>
         public void GetAppResources()
         {
-            string source = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppResources");
+            string source = Path.Combine(Path.GetDirectoryName(typeof(ProjectFileManager).Assembly.Location), "AppResources");
             string system = AppFolderManager.GetFolder(FolderType.systemFolder);
             WorkingMode mode = (_stagedConfManager ?? _confManager).GetWorkingMode();
             try

@@ -138,13 +138,7 @@ namespace calravia.TiIntMM.Managers
             _saveFileDialog = saveFileDialog;
             // Every ProjectModules value except undefined gets a validity slot. A new module needs
             // a matching case in GetPrjModuleFromStep, or its step can never update the slot.
-            foreach (ProjectModules moduleType in Enum.GetValues(typeof(ProjectModules)))
-            {
-                if (moduleType != ProjectModules.undefined)
-                {
-                    _prjValidityManager.AddComponent(moduleType);
-                }
-            }
+            ResetProjectValidity();
 
             // Set once at construction. The dialogs below still fall back to the project home when
             // DefaultFolder is empty.
@@ -261,6 +255,22 @@ namespace calravia.TiIntMM.Managers
         private void _irManager_IRComponentConfigurationStatusChanged(object sender, bool hasFinished)
         {
             
+        }
+
+        /// <summary>
+        /// Every module valid again: at start and for each project made current, so that the
+        /// modules of the project left behind no longer count.
+        /// </summary>
+        private void ResetProjectValidity()
+        {
+            foreach (ProjectModules moduleType in Enum.GetValues(typeof(ProjectModules)))
+            {
+                if (moduleType != ProjectModules.undefined)
+                {
+                    _prjValidityManager.AddComponent(moduleType);
+                }
+            }
+            _projectIsValid = true;
         }
 
         private void _prjValidityManager_ProjectStatusChanged(object sender, bool projectGlobalValidity, ProjectModules currentModule,Dictionary<ProjectModules, ModuleStatus> _modulesValidity)
@@ -453,6 +463,7 @@ namespace calravia.TiIntMM.Managers
                     AppFolderManager.InitAppFolders();
                     _prjManager.GetAppResources();
                     _prjManager.New(Path.Combine(newProjForm.FilePath, newProjForm.FileName));
+                    ResetProjectValidity();
                     _statusbarManager.SetPrjValidity(true);
                     _isPrjLoaded = true;
 
@@ -539,6 +550,7 @@ namespace calravia.TiIntMM.Managers
 
                 if (OperationOk)
                 {
+                    ResetProjectValidity();
                     _statusbarManager.SetPrjValidity(true);
                     _isPrjLoaded = true;
                     // The working mode is taken from the opened project only after the commit.
@@ -673,6 +685,7 @@ namespace calravia.TiIntMM.Managers
                 // returns. The project is created from the content already committed to the system
                 // folder.
                 _prjManager.New(AppFolderManager.GetFolder(FolderType.systemFolder),Path.Combine(newPrj.FilePath,newPrj.FileName));
+                ResetProjectValidity();
                 _statusbarManager.SetPrjValidity(true);
                 _isPrjLoaded = true;
                 
