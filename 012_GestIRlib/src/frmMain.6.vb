@@ -146,8 +146,6 @@ Partial Public Class frmMain
         Dim Key2Write As Boolean
 
 
-        ' In the OLE DB connection string, Mode=12 opens the database share-exclusive, so no other
-        ' connection can hold it while the table is rewritten.
         oCNN.ConnectionString = "Data Source=" & File2Sign & ";Version=3"
         oCNN.Open()
         Me.AnA_DBTableAdapter.Connection = oCNN
