@@ -21,14 +21,6 @@ namespace AMS.Profile
         }
 
         /// <summary>
-        /// The path of the INI file.
-        /// </summary>
-        public string Name
-        {
-            get { return _name; }
-        }
-
-        /// <summary>
         /// The value of entry in section, or an empty string when the file, the section or the
         /// entry is missing.
         /// </summary>

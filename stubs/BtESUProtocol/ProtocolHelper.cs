@@ -65,14 +65,9 @@ namespace calravia.BtESUProtocol
         private BTFileInfo _lastUploadedFileInfo;
 
         /// <summary>
-        /// Where the next device reached lives; a test may point it elsewhere.
-        /// </summary>
-        public string DeviceFolder = SimulatedDevice.DefaultFolder;
-
-        /// <summary>
         /// Pause after each 4 KB block sent, in ms, so the progress can be seen.
         /// </summary>
-        public int BlockDelay = 5;
+        private const int BlockDelay = 5;
 
         /// <summary>
         /// Where an uploaded configuration (as zipConfFileName) and uploaded extras are written.
@@ -306,7 +301,7 @@ namespace calravia.BtESUProtocol
                         if (m.Success && !ports.Contains(m.Groups[1].Value))
                             ports.Add(m.Groups[1].Value);
                     }
-                    string devPort = new SimulatedDevice(DeviceFolder)["serialport"];
+                    string devPort = new SimulatedDevice(SimulatedDevice.DefaultFolder)["serialport"];
                     if (!ports.Contains(devPort))
                         ports.Add(devPort);
                     _serialPorts = ports.OrderBy(s => int.Parse(s)).ToArray();
@@ -341,7 +336,7 @@ namespace calravia.BtESUProtocol
         /// </summary>
         public string[] GetUSBDevices()
         {
-            return new string[] { new SimulatedDevice(DeviceFolder)["usbdevice"] };
+            return new string[] { new SimulatedDevice(SimulatedDevice.DefaultFolder)["usbdevice"] };
         }
 
         #endregion
@@ -456,7 +451,7 @@ namespace calravia.BtESUProtocol
                 int code;
                 try
                 {
-                    SimulatedDevice dev = new SimulatedDevice(DeviceFolder);
+                    SimulatedDevice dev = new SimulatedDevice(SimulatedDevice.DefaultFolder);
                     code = args == null ? CodeOk : Connect(dev, p, args);
                     if (code == CodeOk)
                         code = op(dev);
@@ -600,8 +595,7 @@ namespace calravia.BtESUProtocol
                     dst.Write(buf, 0, n);
                     done += n;
                     Report(OpType.Progress, (int)(done * 100 / total), 0, null);
-                    if (BlockDelay > 0)
-                        Thread.Sleep(BlockDelay);
+                    Thread.Sleep(BlockDelay);
                 }
             }
             return CodeOk;

@@ -237,7 +237,6 @@ namespace Janus.Windows.UI.CommandBars
         public CommandBarType CommandBarType { get; set; }
         public BarsDockStyle DockStyle { get; set; }
         public bool FullRow { get; set; }
-        public int RowIndex { get; set; }
         public InheritableBoolean AllowClose { get; set; }
         public InheritableBoolean AllowCustomize { get; set; }
         public InheritableBoolean AllowMerge { get; set; }

@@ -8,13 +8,7 @@ using System.Windows.Forms;
 
 namespace Janus.Windows.UI.StatusBar
 {
-    public class StatusBarEventArgs : EventArgs
-    {
-        public StatusBarEventArgs(UIStatusBarPanel panel) { Panel = panel; }
-        public UIStatusBarPanel Panel { get; }
-    }
-
-    public delegate void StatusBarEventHandler(object sender, StatusBarEventArgs e);
+    public class StatusBarEventArgs : EventArgs { }
 
     /// <summary>A panel of the status bar: text, image and tool tip shown in its own label.</summary>
     public class UIStatusBarPanel
@@ -64,7 +58,7 @@ namespace Janus.Windows.UI.StatusBar
         public IEnumerator GetEnumerator() { return list.GetEnumerator(); }
     }
 
-    /// <summary>A status bar of keyed panels; a click on a panel raises PanelClick.</summary>
+    /// <summary>A status bar of keyed panels.</summary>
     public class UIStatusBar : StatusStrip
     {
         public UIStatusBar()
@@ -73,20 +67,11 @@ namespace Janus.Windows.UI.StatusBar
             SizingGrip = false;
         }
 
-        public event StatusBarEventHandler PanelClick;
-
         public UIStatusBarPanelCollection Panels { get; }
         public Color PanelsBorderColor { get; set; }
         public bool UseThemes { get; set; } = true;
         public VisualStyle VisualStyle { get; set; }
         public Size ImageSize { get { return ImageScalingSize; } set { ImageScalingSize = value; } }
         public bool ShowToolTips { get { return ShowItemToolTips; } set { ShowItemToolTips = value; } }
-
-        protected override void OnItemClicked(ToolStripItemClickedEventArgs e)
-        {
-            base.OnItemClicked(e);
-            foreach (UIStatusBarPanel p in Panels)
-                if (p.Label == e.ClickedItem) PanelClick?.Invoke(this, new StatusBarEventArgs(p));
-        }
     }
 }

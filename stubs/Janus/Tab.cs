@@ -1,10 +1,6 @@
-// Stand-in for the Janus Windows Forms controls (Janus.Windows.UI.Tab): a tab control with pages,
-// on the WinForms TabControl.
-using System.Windows.Forms;
-
+// Stand-in for the Janus Windows Forms controls (Janus.Windows.UI.Tab): the namespace that 002 and 012 import;
+// no tab control of it is used.
 namespace Janus.Windows.UI.Tab
 {
-    public class UITab : TabControl { }
-
-    public class UITabPage : TabPage { }
+    internal static class TabNamespace { }
 }

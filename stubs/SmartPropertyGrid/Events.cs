@@ -62,8 +62,4 @@ namespace VisualHint.SmartPropertyGrid
     }
 
     public delegate void PropertyChangedEventHandler(object sender, PropertyChangedEventArgs e);
-    public delegate void PropertySelectedEventHandler(object sender, PropertySelectedEventArgs e);
-    public delegate void PropertyButtonClickedEventHandler(object sender, PropertyButtonClickedEventArgs e);
-    public delegate void DisplayedValuesNeededEventHandler(object sender, DisplayedValuesNeededEventArgs e);
-    public delegate void ValueValidationEventHandler(object sender, ValueValidationEventArgs e);
 }

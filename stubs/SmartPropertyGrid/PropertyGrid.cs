@@ -220,10 +220,6 @@ namespace VisualHint.SmartPropertyGrid
         #region Events
 
         public event PropertyChangedEventHandler PropertyChanged;
-        public event PropertySelectedEventHandler PropertySelected;
-        public event PropertyButtonClickedEventHandler PropertyButtonClicked;
-        public event DisplayedValuesNeededEventHandler DisplayedValuesNeeded;
-        public event ValueValidationEventHandler ValueValidation;
 
         protected virtual void OnPropertyChanged(PropertyChangedEventArgs e)
         {
@@ -233,20 +229,14 @@ namespace VisualHint.SmartPropertyGrid
 
         protected virtual void OnPropertySelected(PropertySelectedEventArgs e)
         {
-            if (PropertySelected != null)
-                PropertySelected(this, e);
         }
 
         protected virtual void OnPropertyButtonClicked(PropertyButtonClickedEventArgs e)
         {
-            if (PropertyButtonClicked != null)
-                PropertyButtonClicked(this, e);
         }
 
         protected virtual void OnDisplayedValuesNeeded(DisplayedValuesNeededEventArgs e)
         {
-            if (DisplayedValuesNeeded != null)
-                DisplayedValuesNeeded(this, e);
         }
 
         /// <summary>Raised for each checked value; a refused one shows its message in the comments area.</summary>
@@ -259,8 +249,6 @@ namespace VisualHint.SmartPropertyGrid
             }
             else
                 ShowComment(e.PropertyEnum.Property);
-            if (ValueValidation != null)
-                ValueValidation(this, e);
         }
 
         #endregion

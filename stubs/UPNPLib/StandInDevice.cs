@@ -42,8 +42,8 @@ namespace UPNPLib.StandIn
         public string FriendlyName { get; set; }
         public string ModelName { get; set; }
         public string SerialNumber { get; set; }
-        public string ServiceType { get; set; }
-        public string ServiceId { get; set; }
+        public string ServiceType { get; private set; }
+        public string ServiceId { get; private set; }
         /// <summary>Evented state variables of the device's service and their values.</summary>
         public Dictionary<string, string> Variables { get; private set; }
 

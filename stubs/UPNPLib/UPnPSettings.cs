@@ -1,5 +1,5 @@
 // Stand-in for the Windows UPnP COM library (UPNPLib): the network settings of this replacement.
-// Each value may be given in the program's .config appSettings ("UPNPLib.<Name>") or set in code.
+// Each value may be given in the program's .config appSettings ("UPNPLib.<Name>").
 using System;
 using System.Configuration;
 using System.Net;
@@ -12,13 +12,13 @@ namespace UPNPLib
     public static class UPnPSettings
     {
         /// <summary>Local address the searches are sent from and the event callbacks listen on.</summary>
-        public static string InterfaceAddress = Read("InterfaceAddress", "127.0.0.1");
+        internal static readonly string InterfaceAddress = Read("InterfaceAddress", "127.0.0.1");
         /// <summary>SSDP multicast group (or a unicast address of this machine).</summary>
-        public static string SsdpAddress = Read("SsdpAddress", "239.255.255.250");
+        internal static readonly string SsdpAddress = Read("SsdpAddress", "239.255.255.250");
         /// <summary>SSDP port.</summary>
-        public static int SsdpPort = int.Parse(Read("SsdpPort", "1900"));
+        internal static readonly int SsdpPort = int.Parse(Read("SsdpPort", "1900"));
         /// <summary>Seconds a search waits for answers (the MX of the M-SEARCH).</summary>
-        public static int SearchSeconds = int.Parse(Read("SearchSeconds", "3"));
+        internal static readonly int SearchSeconds = int.Parse(Read("SearchSeconds", "3"));
 
         private static string Read(string name, string defaultValue)
         {

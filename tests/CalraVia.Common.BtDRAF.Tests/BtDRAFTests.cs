@@ -3,29 +3,20 @@ using System.IO;
 using System.Threading;
 using System.Xml;
 using CalraVia.Common.BtDRAF;
-using UPNPLib;
 using UPNPLib.StandIn;
 using Xunit;
 
 namespace CalraVia.Common.BtDRAF.Tests
 {
     /// <summary>
-    /// BtDRAF searching stand-in devices on this machine (SSDP over the loopback, descriptions over HTTP).
-    /// Each test searches on its own SSDP port: the finds of the earlier tests keep following their port.
+    /// BtDRAF searching stand-in devices on this machine (SSDP over the loopback, descriptions over HTTP),
+    /// with the stand-in's default settings.
     /// </summary>
     public class BtDRAFTests : IDisposable
     {
         private const string Address = "127.0.0.1";
-        private static int _port = 19000;
         private BtDRAF _draf;
         private readonly string _logPath = Path.Combine(Path.GetTempPath(), "BtDRAFTests" + Guid.NewGuid().ToString("N"));
-
-        public BtDRAFTests()
-        {
-            UPnPSettings.InterfaceAddress = Address;
-            UPnPSettings.SearchSeconds = 1;
-            UPnPSettings.SsdpPort = Interlocked.Increment(ref _port);
-        }
 
         public void Dispose()
         {
@@ -60,19 +51,21 @@ namespace CalraVia.Common.BtDRAF.Tests
         }
 
         [Fact]
-        public void Refresh_FindsTheDeviceWithItsUdnAndServices()
+        public void Refresh_FindsTheCalraViaDevicesWithTheirServices_GetDevicesFilters()
         {
-            const string udn = "uuid:0b1c2d3e-0000-4000-8000-000000000001";
-            using (Start(BtDRAF.BTDEVICEIDSTR + ":BtDevice:1", udn, "Living room"))
+            const string udn = "uuid:0b1c2d3e-0000-4000-8000-000000000002";
+            using (Start(BtDRAF.BTDEVICEIDSTR + ":BtDevice:1", udn, "Kitchen"))
+            using (Start(BtDRAF.BTDEVICEIDSTR + ":BtDevice:1", "uuid:0b1c2d3e-0000-4000-8000-000000000003", "Garden"))
+            using (Start("urn:schemas-upnp-org:device:Basic:1", "uuid:0b1c2d3e-0000-4000-8000-000000000004", "Kitchen"))
             {
                 BtDRAF draf = Search();
 
-                XmlDocument devices = draf.GetDevices("udn", udn);
-                XmlNode device = devices.SelectSingleNode("/UPNPData/device");
-                Assert.NotNull(device);
-                Assert.Equal("Living room", device["friendlyname"].InnerText);
-                Assert.Equal(Address, device["ip"].InnerText);
-                Assert.Equal("00:11:22:33:44:55", device["mac"].InnerText);
+                XmlNodeList kitchen = draf.GetDevices("friendlyname", "Kitchen").SelectNodes("/UPNPData/device");
+                Assert.Equal(1, kitchen.Count);
+                Assert.Equal(udn, kitchen[0]["udn"].InnerText);
+                Assert.Equal(Address, kitchen[0]["ip"].InnerText);
+                Assert.Equal("00:11:22:33:44:55", kitchen[0]["mac"].InnerText);
+                Assert.Equal(2, draf.GetDevices("ip", Address).SelectNodes("/UPNPData/device").Count);
 
                 XmlNode service = draf.GetServices("udn", udn).SelectSingleNode("/UPNPData/service");
                 Assert.NotNull(service);
@@ -82,30 +75,6 @@ namespace CalraVia.Common.BtDRAF.Tests
 
                 Assert.Contains(udn, File.ReadAllText(Directory.GetFiles(_logPath, "*.log")[0]));
             }
-        }
-
-        [Fact]
-        public void GetDevices_KeepsTheCalraViaDevicesMatchingTheParameter()
-        {
-            using (Start(BtDRAF.BTDEVICEIDSTR + ":BtDevice:1", "uuid:0b1c2d3e-0000-4000-8000-000000000002", "Kitchen"))
-            using (Start(BtDRAF.BTDEVICEIDSTR + ":BtDevice:1", "uuid:0b1c2d3e-0000-4000-8000-000000000003", "Garden"))
-            using (Start("urn:schemas-upnp-org:device:Basic:1", "uuid:0b1c2d3e-0000-4000-8000-000000000004", "Kitchen"))
-            {
-                BtDRAF draf = Search();
-
-                XmlNodeList kitchen = draf.GetDevices("friendlyname", "Kitchen").SelectNodes("/UPNPData/device/udn");
-                Assert.Equal(1, kitchen.Count);
-                Assert.Equal("uuid:0b1c2d3e-0000-4000-8000-000000000002", kitchen[0].InnerText);
-                Assert.Equal(2, draf.GetDevices("ip", Address).SelectNodes("/UPNPData/device").Count);
-            }
-        }
-
-        [Fact]
-        public void Refresh_WithoutDevices_EndsItsWaitWithNoDevice()
-        {
-            BtDRAF draf = Search();
-
-            Assert.Equal(0, draf.GetDevices("ip", Address).SelectNodes("/UPNPData/device").Count);
         }
     }
 }

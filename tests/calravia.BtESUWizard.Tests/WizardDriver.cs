@@ -149,9 +149,7 @@ namespace calravia.BtESUWizard.Tests
 
         public static void UseDevice(string folder)
         {
-            ProtocolHelper h = BtESUProtocolFactory.GetInstance();
-            h.DeviceFolder = folder;
-            h.BlockDelay = 0;
+            Environment.SetEnvironmentVariable("BTESU_DEVICE_FOLDER", folder);
         }
 
         public static string DeviceValue(string folder, string key)

@@ -33,9 +33,7 @@ namespace calravia.TiIntMM.Tests
         private static string UseNewDevice()
         {
             string dev = NewFolder("dev");
-            ProtocolHelper h = BtESUProtocolFactory.GetInstance();
-            h.DeviceFolder = dev;
-            h.BlockDelay = 0;
+            Environment.SetEnvironmentVariable("BTESU_DEVICE_FOLDER", dev);
             return dev;
         }
 

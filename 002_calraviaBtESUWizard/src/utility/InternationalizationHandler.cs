@@ -21,18 +21,6 @@ namespace calravia.BtESUWizard.utility
         }
 
         /// <summary>
-        /// Sets again the texts of every object, from GenericUtility.RM.
-        /// </summary>
-        public static void LocalizeAll()
-        {
-            lock (_objects)
-            {
-                foreach (LocalizedObj obj in _objects)
-                    obj.Localize();
-            }
-        }
-
-        /// <summary>
         /// Forgets every object; the wizard calls it when its window goes.
         /// </summary>
         public static void Clear()
