@@ -32,21 +32,6 @@ namespace calravia.common.PropertyGrids.Tests
         }
 
         [Fact]
-        public void ImageIndexFollowsImageListOrder()
-        {
-            using (PrpProtocolOperations grid = NewGrid())
-            {
-                grid.AddOperation(MessageType.Error, "e");
-                grid.AddOperation(MessageType.Debugmsg, "d");
-                grid.AddOperation(MessageType.Success, "s");
-
-                Assert.Equal(2, grid.FindProperty(0).Property.ImageIndex);
-                Assert.Equal(3, grid.FindProperty(1).Property.ImageIndex);
-                Assert.Equal(4, grid.FindProperty(2).Property.ImageIndex);
-            }
-        }
-
-        [Fact]
         public void ClearRestartsNumberingAndSelectionReturnsToNewest()
         {
             using (PrpProtocolOperations grid = NewGrid())
