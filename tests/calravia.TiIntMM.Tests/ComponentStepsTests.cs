@@ -7,6 +7,8 @@ using System.Windows.Forms;
 using System.Xml;
 using calravia.common.utils;
 using calravia.Plugins;
+using calravia.TiIntMM.IRManagement.Model;
+using calravia.TiIntMM.IRManagement.Service;
 using calravia.TiIntMM.Managers;
 using calravia.TiIntMM.Utility;
 using VisualHint.SmartPropertyGrid;
@@ -196,6 +198,59 @@ namespace calravia.TiIntMM.Tests
             Open(prjFile);
             Assert.Equal(WizardManager.WizardStep.DeviceConfiguration, Step());
             Assert.Equal("57", Ui.Get(() => Convert.ToString(Row("Indirizzo differenziato").Property.Value.GetValue())));
+        }
+
+        [Fact]
+        public void DeviceConfiguration_TheIRSourcesEditorListsTheIRSequences_AndTheChosenOneIsSaved()
+        {
+            string prjFile = NewProject("radioButton2", "irsources");
+            Ui.Do(() =>
+            {
+                IRProjectData data = IRProjectData.Load(null);
+                data.Sequences.Add(new Sequence { Id = 4, Name = "Tv on" });
+                data.Sequences.Add(new Sequence { Id = 7, Name = "Tv off" });
+                data.Save();
+            });
+            // From IR Gest (the first step) to Device configuration.
+            for (int i = 0; i < 6; i++)
+                Ui.Do(() => TiIntMMHelper.Controller.Navigate(WizardManager.NavigationTarget.Forward, false));
+            Assert.Equal(WizardManager.WizardStep.DeviceConfiguration, Step());
+
+            // A source added in the IR sources' editor and its "on" command chosen in its own editor.
+            PluginsForm sources = null;
+            object[] listed = null;
+            Ui.Do(() =>
+            {
+                Grid().SelectProperty(Row("Sorgenti IR"));
+                Row("Sorgenti IR").Property.InPlaceCtrlInAction.Controls.OfType<Button>().Single().PerformClick();
+            }, f =>
+            {
+                if (!(f is PluginsForm)) return false;
+                sources = (PluginsForm)f;
+                sources.uiButtonAdd.PerformClick();
+                BTPropertyGrid grid = FindGrid(f);
+                f.BeginInvoke((MethodInvoker)(() => grid.FindProperty(1).Property.InPlaceCtrlInAction.Controls.OfType<Button>().Single().PerformClick()));
+                return true;
+            }, f =>
+            {
+                if (!(f is PluginsForm) || f == sources) return false;
+                BTPropertyGrid grid = FindGrid(f);
+                listed = grid.FindProperty(4).Property.Value.DisplayedValues;
+                Edit(grid, grid.FindProperty(4), "1");
+                ((PluginsForm)f).uiButtonConfirm.PerformClick();
+                return true;
+            }, f =>
+            {
+                if (f != sources) return false;
+                sources.uiButtonConfirm.PerformClick();
+                return true;
+            });
+            Assert.Equal(new object[] { "Tv on", "Tv off" }, listed);
+
+            Click("uiButtonSave");
+            string saved = Saved(prjFile, "conf.xml").SelectSingleNode("/configuratore/setup/plugin/ir_sources").InnerText;
+            Assert.Contains("<irpause>4</irpause>", saved);
+            Assert.Contains("<iron>7</iron>", saved);
         }
 
         private static BTPropertyGrid FindGrid(Control parent)

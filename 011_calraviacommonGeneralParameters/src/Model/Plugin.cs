@@ -5,6 +5,7 @@ using System.IO;
 using System.Reflection;
 
 using calravia.common.Exceptions;
+using calravia.common.GeneralParameters.Parser;
 
 namespace calravia.common.GeneralParameters.Model
 {
@@ -97,6 +98,22 @@ namespace calravia.common.GeneralParameters.Model
                 }
             }
             throw new BTException("Plugin " + plugin.Id + ": no constructor for the given parameters");
+        }
+
+        /// <summary>
+        /// Ai plug-in che prendono un range (SetRange(List&lt;int&gt;, List&lt;string&gt;): le sorgenti IR)
+        /// passa le sequenze IR del progetto, id e nome degli IRSeq della sezione IR del conf.xml;
+        /// senza sequenze le liste sono vuote.
+        /// </summary>
+        public static void SetRange(object plugin, string xmlConfPath)
+        {
+            MethodInfo setRange = plugin.GetType().GetMethod("SetRange", new Type[] { typeof(List<int>), typeof(List<string>) });
+            if (setRange != null)
+            {
+                setRange.Invoke(plugin, new object[] {
+                    XMLConfParser.ReadValues(xmlConfPath, "/configuratore/IR/sequences/IRSeq/@id").ConvertAll(int.Parse),
+                    XMLConfParser.ReadValues(xmlConfPath, "/configuratore/IR/sequences/IRSeq/@name") });
+            }
         }
 
         /// <summary>

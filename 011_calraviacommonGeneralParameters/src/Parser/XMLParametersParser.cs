@@ -731,6 +731,7 @@ namespace calravia.common.GeneralParameters.Parser
                             new Model.Plugin(_id, _asmb, _cl),
                             pluginParamList
                         );
+                    Model.PluginManager.SetRange(p.Plugin, _xmlConfPath);
                     break;
                 }
             }

@@ -106,11 +106,14 @@ namespace calravia.Plugins
         #region Methods
         /// <summary>
         /// How the editor opened by the last Show was closed: RESP_OK (confirmed), Cancel (the
-        /// cancel button) or None (closed otherwise).
+        /// cancel button) or None (closed otherwise, or no editor made). The response is read
+        /// once: it is None again until another editor is closed.
         /// </summary>
         public Response GetResponse()
         {
-            return _givenResponse;
+            Response response = _givenResponse;
+            _givenResponse = Response.None;
+            return response;
         }
 
         /// <summary>
