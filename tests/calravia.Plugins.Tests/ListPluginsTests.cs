@@ -137,6 +137,19 @@ namespace calravia.Plugins.Tests
             Assert.Equal("Lettore DVD", dvd.Descr);
             Assert.Equal(3, dvd.Iron);
             Assert.Equal(6, dvd.Irplay);
+
+            // the same change confirmed inside an editor closed with X: not confirmed
+            ShowAndDrive(plugin, (form, grid) =>
+            {
+                ShowAndDrive(() => ScheduleScenarioTests.ClickButton(grid, 2), (inner, innerGrid) =>
+                {
+                    Edit(innerGrid, 1, "Lettore CD");
+                    inner.uiButtonConfirm.PerformClick();
+                });
+                form.Close();
+            });
+            Assert.Equal(Response.None, plugin.GetResponse());
+            Assert.Equal("Lettore DVD", ((ListOfIRSourcesEntity)plugin.GetValues()[1]).Descr);
         }
     }
 

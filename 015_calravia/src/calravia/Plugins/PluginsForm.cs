@@ -26,6 +26,7 @@ namespace calravia.Plugins
         private TableLayoutPanel uiTableLayoutPanel;
         private FlowLayoutPanel uiButtonsPanel;
         private bool _closing;
+        private Response _response = Response.None;
         private readonly Form _previousForm;
 
         public event ConfirmClickedEventHandler ConfirmClicked;
@@ -135,6 +136,8 @@ namespace calravia.Plugins
         {
             base.OnFormClosed(e);
             PluginsUtility.RestoreForm(this, _previousForm);
+            // closed without its buttons (X): not confirmed, whatever an inner editor answered
+            PluginsUtility.SetResponse(_response);
         }
 
         protected override void Dispose(bool disposing)
@@ -158,7 +161,9 @@ namespace calravia.Plugins
 
         private void uiButtonCancel_Click(object sender, EventArgs e)
         {
-            PluginsUtility.SetResponse(Response.Cancel);
+            // Mono raises the close events of a modal form for its cancel button before this handler
+            _response = Response.Cancel;
+            PluginsUtility.SetResponse(_response);
             this.Close();
         }
         #endregion Methods
