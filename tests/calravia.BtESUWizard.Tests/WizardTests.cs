@@ -23,11 +23,11 @@ namespace calravia.BtESUWizard.Tests
         /// The rule-based RunEmbedded (the XML entry's), language English; true when completed.
         /// </summary>
         private static bool RunWithRules(OperationType op, SupportedProtocol p, string work, string tmp,
-            ref List<BTFileInfo> files, List<ExtraFileRule> rules)
+            ref List<BTFileInfo> files, List<ExtraFileRule> rules, string watershedVer = null)
         {
             DeviceInfo info;
             bool completed;
-            BtESUWizard.RunEmbedded(null, op.ToString(), op, p, "en", work, tmp, tmp, "1", null, "cp", "fp", "1", "1", "1", NoVids,
+            BtESUWizard.RunEmbedded(null, op.ToString(), op, p, "en", work, tmp, tmp, "1", watershedVer, "cp", "fp", "1", "1", "1", NoVids,
                 "", "", "", "", "", "", "", "", "", "", "conf.zip", work, 0, 1, 1, 0, "001", 0,
                 ref files, rules, null, 0, out info, out completed);
             return completed;
@@ -161,6 +161,76 @@ namespace calravia.BtESUWizard.Tests
         }
 
         [Fact]
+        public void UploadExtra_FetchesTheDeviceCopyOfTheProjectExtra()
+        {
+            string dev = W.NewFolder("dev"), work = W.NewFolder("work"), tmp = W.NewFolder("tmp");
+            W.UseDevice(dev);
+            string stored = Path.Combine(dev, "extra", "2");
+            Directory.CreateDirectory(stored);
+            W.Extra(stored, 2, "2.0.0");
+            File.WriteAllText(Path.Combine(stored, ".pwd"), "xp");
+            W.Extra(work, 2, "1.0.0");
+            List<BTFileInfo> files = new List<BTFileInfo> { new BTFileInfo(work, "extra2.zip", "xp", true) };
+            bool completed;
+
+            using (W d = new W(W.Next, W.Next, W.End))
+            {
+                completed = RunWithRules(OperationType.UploadExtra, SupportedProtocol.USB, work, tmp, ref files, null);
+                Assert.False(d.TimedOut);
+            }
+            Assert.True(completed);
+            Assert.Equal(tmp, files[0].Folder);
+            Assert.Equal("2.0.0", files[0].ExtraXmlInfo.Ver);
+            Assert.True(File.Exists(Path.Combine(tmp, "extra2.zip")));
+        }
+
+        /// <summary>
+        /// Both take the package of the working folder; the last-version update is given its
+        /// watershed version (below it the recovery and the configuration would follow).
+        /// </summary>
+        [Theory]
+        [InlineData(OperationType.FirmwareUpdateRecovery, "recoveryver")]
+        [InlineData(OperationType.FirmwareUpdateLastFwVersion, "fwver")]
+        public void FirmwareFromWorkingFolder_OverUsb_DeviceHoldsThePackageVersion(OperationType op, string key)
+        {
+            string dev = W.NewFolder("dev"), work = W.NewFolder("work");
+            W.UseDevice(dev);
+            W.Zip(work, "fw-2.3.4.fwz", "fp", "version.txt", "2.3.4");
+            List<BTFileInfo> files = new List<BTFileInfo>();
+            bool completed;
+
+            using (W d = new W(W.Next, W.Next, W.End))
+            {
+                completed = RunWithRules(op, SupportedProtocol.USB, work, work, ref files, null, "1.0");
+                Assert.False(d.TimedOut);
+            }
+            Assert.True(completed);
+            Assert.Equal("2.3.4", W.DeviceValue(dev, key));
+            Assert.True(File.Exists(Path.Combine(dev, "firmware", "fw-2.3.4.fwz")));
+        }
+
+        [Fact]
+        public void FirmwareUpdateUboot_OnTheChosenSerialPort_WritesFirmwareAndRecovery()
+        {
+            string dev = W.NewFolder("dev"), work = W.NewFolder("work");
+            W.UseDevice(dev);
+            W.Zip(work, "fw.fwz", "fp", "version.txt", "2.3.4");
+            List<BTFileInfo> files = new List<BTFileInfo>();
+            bool completed;
+
+            // The port list is there once the search has ended (Next enabled again).
+            using (W d = new W(W.Next, f => W.Find(f, "btnNext").Enabled && W.Set("uiComboBoxPort", "1")(f), W.Next, W.End))
+            {
+                completed = RunWithRules(OperationType.FirmwareUpdateUboot, SupportedProtocol.Serial, work, work, ref files, null);
+                Assert.False(d.TimedOut);
+                Assert.Equal(new[] { "Connection", "SerialPort", "DataTransfer" }, d.Steps);
+            }
+            Assert.True(completed);
+            Assert.Equal("2.3.4", W.DeviceValue(dev, "fwver"));
+            Assert.Equal("2.3.4", W.DeviceValue(dev, "recoveryver"));
+        }
+
+        [Fact]
         public void FirmwareUpdateRecovery_WithoutFirmwareFile_EndsWithFileNotFound()
         {
             string dev = W.NewFolder("dev"), work = W.NewFolder("work");
@@ -214,6 +284,30 @@ namespace calravia.BtESUWizard.Tests
                 Assert.Contains("Firmware version: 1.0.70", d.Lines);
                 Assert.Contains("Operating mode: application running", d.Lines);
             }
+        }
+
+        [Fact]
+        public void Standalone_DownloadConfigurationOverUsb_StoresItWithTheClock_ThenUnInit()
+        {
+            string dev = W.NewFolder("dev"), work = W.NewFolder("work");
+            W.UseDevice(dev);
+            W.Zip(work, "conf.zip", "cp", "conf.xml", "<conf/>");
+
+            using (W d = new W(W.Select("listOperations", 2), W.Next, W.Check("rdUSB"), W.Next, W.Next, W.End))
+            {
+#pragma warning disable 612
+                BtESUWizard.RunStandalone("Standalone", OperationType.Undefined, "en", work, work, work, "1", "cp", "fp", "1", "1", "1",
+                    null, "", "", "", "", "", "", "", "", "", "", "conf.zip", work, 0, 1, 1, 0, "", "", "", "", "001", 0,
+                    new List<BTFileInfo> { new BTFileInfo(work, "conf.zip", "cp", false) }, null, NoVids);
+#pragma warning restore 612
+                Assert.False(d.TimedOut);
+                Assert.Equal(new[] { "Operation", "Connection", "USBDevice", "DataTransfer" }, d.Steps);
+            }
+            // As a host does once the wizard has closed: the protocol stops, the window is gone.
+            BtESUWizard.UnInit();
+
+            Assert.True(File.Exists(Path.Combine(dev, "conf", "conf.zip")));
+            Assert.Contains("*001*", W.DeviceValue(dev, "clock"));
         }
 
         [Fact]
