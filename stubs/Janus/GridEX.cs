@@ -447,6 +447,12 @@ namespace Janus.Windows.GridEX
             if (cell != null && !cell.ReadOnly) BeginEdit(true);
         }
 
+        internal void EndEditRow(GridEXRow r)
+        {
+            if (base.CurrentCell?.OwningRow == r.GridRow) CancelEdit();
+            LoadRow(r);
+        }
+
         /// <summary>Selects the text of the cell being edited.</summary>
         public void SelectCurrentCellText()
         {
@@ -459,6 +465,13 @@ namespace Janus.Windows.GridEX
         #endregion
 
         #region Grid events
+
+        /// <summary>No selection or cell events while the rows are cleared by the disposal.</summary>
+        protected override void Dispose(bool disposing)
+        {
+            loading = true;
+            base.Dispose(disposing);
+        }
 
         protected override void OnSelectionChanged(EventArgs e)
         {

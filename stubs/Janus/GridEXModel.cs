@@ -290,8 +290,9 @@ namespace Janus.Windows.GridEX
 
         public void BeginEdit() { Grid.BeginEditRow(this); }
 
-        /// <summary>Ends the edit of the row; the row is loaded again (LoadingRow).</summary>
-        public void EndEdit() { Grid.LoadRow(this); }
+        /// <summary>Ends the edit of the row: its cell editor is closed (the values written meanwhile are
+        /// the row's) and the row is loaded again (LoadingRow).</summary>
+        public void EndEdit() { Grid.EndEditRow(this); }
     }
 
     /// <summary>The cells of a row, by index or by column key.</summary>

@@ -173,15 +173,43 @@ Public Class StereoProjectTests
         End Try
     End Sub
 
-    ''' <summary>Event test (cmdTestEventi) on the ON event: the device plays its commands.</summary>
+    ''' <summary>A catalogue command learned from the simulated remote, as SELECTED_COMMAND holds it.</summary>
+    Private Shared Function Selected(ByVal key As String) As DataRow
+        Dim c As New cCommandStereo
+        Learn(c, key)
+        Return New TiTotalIRDataSet.SELECTED_COMMANDDataTable().Rows.Add(c.Modello, c.CLSID, c.Tipo, c.Marca, c.Comando, False, c.ParamData, c.RowData, c.Freq, c.Duty)
+    End Function
+
+    ''' <summary>
+    ''' The ON event filled from its grid (a command goes to the current row's slot, the reloaded
+    ''' grid moves to the next free one), its second command moved up with UP and back with DOWN,
+    ''' then the event test (cmdTestEventi) plays it on the device.
+    ''' </summary>
     <Fact>
     Public Sub EventTest_PlaysTheSelectedEvent()
         Dim host As TiStereoControl.frmMain = Nothing
         Dim main As GestIRlib.frmMain = Start(host)
         Try
-            MakeProject(main)
+            ModGen.glStereoCommand = New cStereoCommand
             Dim tree As TreeView = main.Controls.Find("TWStereo", True)(0)
+            Dim grid As Janus.Windows.GridEX.GridEX = main.Controls.Find("grdEventStereo", True)(0)
             tree.SelectedNode = tree.Nodes("NON")
+            User.Invoke(main, "LoadGRDStereoConfig", "NON")
+            For Each key As String In {"POWER", "VOL_UP"}
+                Assert.True(CBool(User.Invoke(main, "UpdateStereoCommand", Selected(key))))
+                User.Invoke(main, "LoadGRDStereoConfig", "NON")
+            Next
+            Dim ev As cStereoEvent = ModGen.glStereoCommand.Evento_ON
+            Assert.Equal({"POWER", "VOL_UP"}, {ev.evCommand1.Comando, ev.evCommand2.Comando})
+            Assert.Equal(4, grid.RowCount)
+
+            For Each move As String In {"UP", "DOWN"}
+                grid.Row = If(move = "UP", 1, 0)
+                User.Invoke(main, "grdEventStereo_ColumnButtonClick", grid, New Janus.Windows.GridEX.ColumnActionEventArgs(grid.RootTable.Columns(move)))
+                Assert.Equal(If(move = "UP", {"VOL_UP", "POWER"}, {"POWER", "VOL_UP"}), {ev.evCommand1.Comando, ev.evCommand2.Comando})
+                Assert.Equal("VOL_UP", grid.CurrentRow.Cells("command").Value)
+            Next
+
             Dim shown As String = Nothing
             Using New User(DialogResult.Yes, Sub(f)
                                                  shown = f.Controls.Find("lblResult", True)(0).Text

@@ -24,6 +24,8 @@ namespace calravia.TiIntMM.IRManagement.GUI
         {
             this.Dock = DockStyle.Fill;
             this.BackColor = Color.WhiteSmoke;
+            // Not the Transparent fore colour of the main layout, which some step pages pass on.
+            this.ForeColor = Color.Black;
             _data = IRProjectData.Load(null);
         }
 
