@@ -137,7 +137,7 @@ namespace calravia.BtESUWizard
             WizardParameter.CustomChecks = customChecks ?? new int[0];
 
             GenericUtility.SetLog(logFolder, logLevel);
-            GenericUtility.Log.Log("Wizard started: operation {0}, protocols {1}", operation, defaultAllowedProtocols);
+            GenericUtility.Log.Log("Wizard started: operation {0}, protocols {1}", WizardParameter.OperationName(operation), defaultAllowedProtocols);
 
             btESUProtocol = BtESUProtocolFactory.GetInstance();
             btESUProtocol.Init(projectTmpFolder, zipConfFileName);
@@ -240,7 +240,7 @@ namespace calravia.BtESUWizard
             IStep s = sm.CurrentIStep;
             if (s != null)
                 s.UnInit();
-            GenericUtility.Log.Log("Wizard closed: operation {0}, completed {1}", WizardParameter.OperType, OperationCompleted);
+            GenericUtility.Log.Log("Wizard closed: operation {0}, completed {1}", WizardParameter.OperationName(WizardParameter.OperType), OperationCompleted);
         }
 
         #region Localized Object Implementation

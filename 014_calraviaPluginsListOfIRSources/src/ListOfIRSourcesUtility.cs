@@ -56,7 +56,7 @@ namespace calravia.Plugins.ListOfIRSources
         /// Costruttore con selezione multipla abilitata
         /// </summary>
         /// <param name="initialLang">lingua</param>
-        /// <param name="textID">true testo falso label</param>
+        /// <param name="textID">true label falso testo</param>
         /// <param name="logLevel">livello di log</param>
         public ListOfIRSourcesUtility(string initialLang, bool textID, int logLevel)
         {
@@ -88,8 +88,8 @@ namespace calravia.Plugins.ListOfIRSources
                 // Must run before anything reads RM, since the error dialogs and the forms all
                 // take their strings from it.
                 _rm = LanguageManager.InitLanguage(initialLang, System.Reflection.Assembly.GetExecutingAssembly(), null);
-                _rm.TextID = textID;									//RM.TextID = true visualizza le stringhe
-                                                                        //RM.TextID = false visualizza le label delle stringhe
+                _rm.TextID = textID;									//RM.TextID = true visualizza le label delle stringhe
+                                                                        //RM.TextID = false visualizza le stringhe
 
                 //Creazione del nuovo logger
                 bool logLevelOn = logLevel > 0;				//il plugin viene inizializzato con numero>0 quando voglio il log

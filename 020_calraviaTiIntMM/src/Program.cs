@@ -33,8 +33,6 @@ namespace calravia.TiIntMM
             GenericUtility.IniUser = new Ini(Path.Combine(AppFolderManager.GetFolder(FolderType.iniFolder), ConfiguratorAttributes.SoftwareName + ".ini"));
             string lang = GenericUtility.GetIniValue("Utility", "Language");
             GenericUtility.ChangeLanguage(lang == string.Empty ? "it" : lang);
-            // The components hosted in the steps show their texts, not the text ids.
-            GenericUtility.TextID = true;
 
             foreach (string arg in args)
             {

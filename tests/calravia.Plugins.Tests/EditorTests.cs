@@ -19,7 +19,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void ConfirmReturnsTheEditedValue()
         {
-            DiffAddressUtility plugin = new DiffAddressUtility("it", true, 0);
+            DiffAddressUtility plugin = new DiffAddressUtility("it", false, 0);
             plugin.SetValues(new ArrayList { "37" });
 
             ShowAndDrive(plugin, (form, grid) =>
@@ -35,7 +35,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void CancelKeepsTheOldValue()
         {
-            VCTAddressUtility plugin = new VCTAddressUtility("it", true, 0);
+            VCTAddressUtility plugin = new VCTAddressUtility("it", false, 0);
             plugin.SetValues(new ArrayList { "17#2" });
 
             ShowAndDrive(plugin, (form, grid) =>
@@ -52,7 +52,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void ANumberOutOfRangeIsRefusedWithItsMessage()
         {
-            IPAddressUtility plugin = new IPAddressUtility("it", true, 0, (int)IPType.classicIP, "192.168.0.1");
+            IPAddressUtility plugin = new IPAddressUtility("it", false, 0, (int)IPType.classicIP, "192.168.0.1");
             plugin.SetValues(new ArrayList { "192.168.1.10" });
 
             ShowAndDrive(plugin, (form, grid) =>

@@ -26,10 +26,10 @@ namespace calravia.Plugins.Tests
         {
             ArrayList values = new ArrayList { "37", "0", "5", "#3", "30", "#0", "123" };
 
-            AutomationAddressUtility unicast = new AutomationAddressUtility("it", true, 0, AddressType.Unicast, true, false);
+            AutomationAddressUtility unicast = new AutomationAddressUtility("it", false, 0, AddressType.Unicast, true, false);
             Assert.Equal(new object[] { true, false, false, false, false, false, false }, unicast.IsValid(values).ToArray());
 
-            AutomationAddressUtility worldwide = new AutomationAddressUtility("it", true, 0, AddressType.worldwide, true, false);
+            AutomationAddressUtility worldwide = new AutomationAddressUtility("it", false, 0, AddressType.worldwide, true, false);
             Assert.Equal(new object[] { true, true, true, true, false, false, false }, worldwide.IsValid(values).ToArray());
             worldwide.SetValues(new ArrayList { "#3" });
             Assert.Equal("Gruppo 3", worldwide.GetDescription());
@@ -38,7 +38,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void TheEditorReturnsTheAddressOfAnotherKind()
         {
-            AutomationAddressUtility plugin = new AutomationAddressUtility("it", true, 0, AddressType.worldwide, true, false);
+            AutomationAddressUtility plugin = new AutomationAddressUtility("it", false, 0, AddressType.worldwide, true, false);
             plugin.SetValues(new ArrayList { "37" });
 
             ShowAndDrive(plugin, (form, grid) =>
@@ -64,7 +64,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void AStartWithoutAPointToPointAddressIsRefused()
         {
-            ScheduleScenarioUtility plugin = new ScheduleScenarioUtility("it", true, 0);
+            ScheduleScenarioUtility plugin = new ScheduleScenarioUtility("it", false, 0);
             ScheduleScenarioValidationResult result = (ScheduleScenarioValidationResult)plugin.IsValid(new ArrayList { Entity("0") })[0];
 
             Assert.False(result.IsValid);
@@ -75,7 +75,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void AnEditedDescriptionIsConfirmed()
         {
-            ScheduleScenarioUtility plugin = new ScheduleScenarioUtility("it", true, 0);
+            ScheduleScenarioUtility plugin = new ScheduleScenarioUtility("it", false, 0);
             plugin.SetValues(new ArrayList { Entity("11") });
 
             ShowAndDrive(plugin, (form, grid) =>
@@ -86,6 +86,24 @@ namespace calravia.Plugins.Tests
 
             Assert.Equal(Response.RESP_OK, plugin.GetResponse());
             Assert.Equal("Buongiorno", ((ScheduleScenarioEntity)plugin.GetValues()[0]).StartDescr);
+        }
+
+        [Fact]
+        public void TheAddressEditorOpenedFromTheGridShowsItsTexts()
+        {
+            ScheduleScenarioUtility plugin = new ScheduleScenarioUtility("it", false, 0);
+            plugin.SetValues(new ArrayList { Entity("11") });
+
+            ShowAndDrive(plugin, (form, grid) =>
+            {
+                ShowAndDrive(() => ClickButton(grid, 3), (inner, innerGrid) =>
+                {
+                    Assert.Equal("Conferma", inner.uiButtonConfirm.Text);
+                    Assert.Equal("Valore codificato", innerGrid.FindProperty(2).Property.DisplayName);
+                    inner.uiButtonCancel.PerformClick();
+                });
+                form.uiButtonCancel.PerformClick();
+            });
         }
 
         /// <summary>Presses the "..." button of the row id.</summary>
@@ -104,7 +122,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void XmlReadIsWrittenBackAndALongDescriptionIsRefused()
         {
-            ListOfIRSourcesUtility plugin = new ListOfIRSourcesUtility("it", true, 0);
+            ListOfIRSourcesUtility plugin = new ListOfIRSourcesUtility("it", false, 0);
             plugin.SetXmlData(Xml);
 
             Assert.Equal(Xml, plugin.GetXmlData());
@@ -117,7 +135,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void ASourceChangedInItsOwnEditorIsConfirmed()
         {
-            ListOfIRSourcesUtility plugin = new ListOfIRSourcesUtility("it", true, 0);
+            ListOfIRSourcesUtility plugin = new ListOfIRSourcesUtility("it", false, 0);
             plugin.SetRange(new List<int> { 1, 2, 3 }, new List<string> { "Pausa TV", "Play TV", "Accendi TV" });
             plugin.SetXmlData(Xml);
 
@@ -148,7 +166,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void AnIRSourceAndAudioSourcesAreReadAndWrittenBack()
         {
-            ListOfMultimediaSourcesUtility plugin = new ListOfMultimediaSourcesUtility("it", true, 0);
+            ListOfMultimediaSourcesUtility plugin = new ListOfMultimediaSourcesUtility("it", false, 0);
             plugin.SetXmlData("<type>1</type>" + IR + Audio, true, 1);
 
             ListOfMultimediaSourcesEntity entity = (ListOfMultimediaSourcesEntity)plugin.GetValues()[0];
@@ -162,7 +180,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void TheEditedTypeIsConfirmedWithTheSources()
         {
-            ListOfMultimediaSourcesUtility plugin = new ListOfMultimediaSourcesUtility("it", true, 0);
+            ListOfMultimediaSourcesUtility plugin = new ListOfMultimediaSourcesUtility("it", false, 0);
             plugin.SetXmlData("<type>0</type>" + IR + Audio, true, 1);
 
             ShowAndDrive(plugin, (form, grid) =>

@@ -17,7 +17,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void SecondsComeBackAndAnHourPastTheDayIsRefused()
         {
-            CondTimeUtility plugin = new CondTimeUtility("it", true, 0);
+            CondTimeUtility plugin = new CondTimeUtility("it", false, 0);
             plugin.SetValues(new ArrayList { "3661" });
 
             Assert.Equal(new object[] { "3661" }, plugin.GetValues().ToArray());
@@ -31,7 +31,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void ValuesSetComeBackAndEachKindOfAddressIsChecked()
         {
-            DiffAddressUtility plugin = new DiffAddressUtility("it", true, 0);
+            DiffAddressUtility plugin = new DiffAddressUtility("it", false, 0);
             plugin.SetValues(new ArrayList { "37" });
 
             Assert.Equal(new object[] { "37" }, plugin.GetValues().ToArray());
@@ -50,14 +50,14 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void AddressesAndMasksFollowTheirOwnRanges()
         {
-            IPAddressUtility plugin = new IPAddressUtility("it", true, 0, (int)IPType.classicIP, "192.168.0.1");
+            IPAddressUtility plugin = new IPAddressUtility("it", false, 0, (int)IPType.classicIP, "192.168.0.1");
             plugin.SetValues(new ArrayList { "192.168.1.10" });
 
             Assert.Equal(new object[] { "192.168.1.10" }, plugin.GetValues().ToArray());
             Assert.Equal(new object[] { true }, plugin.IsValid().ToArray());
             Assert.Equal(new object[] { true, false, false, false }, plugin.IsValid(new ArrayList { "192.168.1.10", "192.168.1.255", "10.0.0", "10.0.x.1" }).ToArray());
 
-            IPAddressUtility mask = new IPAddressUtility("it", true, 0, (int)IPType.mask, "255.255.255.0");
+            IPAddressUtility mask = new IPAddressUtility("it", false, 0, (int)IPType.mask, "255.255.255.0");
             Assert.Equal(new object[] { true }, mask.IsValid(new ArrayList { "255.255.255.255" }).ToArray());
         }
     }
@@ -67,7 +67,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void PrivateAndPublicAddressesComeBackAndOutOfRangeIsRefused()
         {
-            VCTAddressUtility plugin = new VCTAddressUtility("en", true, 0);
+            VCTAddressUtility plugin = new VCTAddressUtility("en", false, 0);
             plugin.SetValues(new ArrayList { "17#2" });
 
             Assert.Equal(new object[] { "17#2" }, plugin.GetValues().ToArray());
@@ -84,7 +84,7 @@ namespace calravia.Plugins.Tests
         [Fact]
         public void XmlReadIsWrittenBackAndBadSourcesAreFlaggedByField()
         {
-            ListOfSourcesUtility plugin = new ListOfSourcesUtility("it", true, 0);
+            ListOfSourcesUtility plugin = new ListOfSourcesUtility("it", false, 0);
             plugin.SetXmlData(Xml);
 
             Assert.Equal(Xml, plugin.GetXmlData());

@@ -60,7 +60,7 @@ namespace calravia.common.GeneralParameters.Tests
 
         private void Parse(string genpars, string conf)
         {
-            XMLParametersParser.ParseXMLParametersFile("en", true, 0, Entities.model, genpars, conf);
+            XMLParametersParser.ParseXMLParametersFile("en", false, 0, Entities.model, genpars, conf);
         }
 
         [Fact]
@@ -125,7 +125,7 @@ namespace calravia.common.GeneralParameters.Tests
         {
             string conf = Conf("<rete><modalita>0</modalita><server>10.0.0.5:80</server></rete>");
             BTGeneralParameters editor = new BTGeneralParameters();
-            editor.InitComponent(_rm, Genpars(), conf, "en", true, 0);
+            editor.InitComponent(_rm, Genpars(), conf, "en", false, 0);
 
             Parameter porta = Entities.model.GetParameter("porta");
             Assert.Equal("80", porta.Value);

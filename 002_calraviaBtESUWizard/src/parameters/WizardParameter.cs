@@ -196,6 +196,15 @@ namespace calravia.BtESUWizard.parameters
 		}
 		
 		/// <summary>
+		/// The operation's own name: ToString may give the alias (Download, Upload) sharing its value.
+		/// </summary>
+		public static string OperationName(OperationType op)
+		{
+			return op == OperationType.Download ? nameof(OperationType.DownloadFullConfiguration)
+				: op == OperationType.Upload ? nameof(OperationType.UploadConf) : op.ToString();
+		}
+
+		/// <summary>
 		/// Returns every session value to its default so a new run begins clean. RebootMinDelay,
 		/// WatershedVer, DevInfo, ExtraFileName, ExtraPwd, AppWorkingFolder, the USB serial
 		/// timeouts and RunMode are left unchanged.

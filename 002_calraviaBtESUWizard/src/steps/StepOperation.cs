@@ -117,7 +117,7 @@ namespace calravia.BtESUWizard.steps
             int sel = listOperations.SelectedIndex;
             listOperations.Items.Clear();
             foreach (OperationType op in _operations)
-                listOperations.Items.Add(GenericUtility.RM.GetString("operation." + op.ToString()));
+                listOperations.Items.Add(GenericUtility.RM.GetString("operation." + WizardParameter.OperationName(op)));
             listOperations.SelectedIndex = sel;
         }
         #endregion

@@ -33,6 +33,7 @@ namespace calravia.TiIntMM.IRManagement.GUI
             GestIrForm.OperatingMode = GestIRlib.frmMain.enModeType.IRRead;
             GestIrForm.FolderName = CatalogueFolder;
             GestIrForm.FolderBckDB = "system";
+            GestIrForm.UICulture = GenericUtility.Lang;
             // One PIC code per command: no more commands than codes.
             GestIrForm.MaxCommandSelected = IRHeaderConverter.ht.Count.ToString();
             GestIrForm.Dock = System.Windows.Forms.DockStyle.Fill;

@@ -5,13 +5,13 @@ using System.Resources;
 namespace calravia.common.ResManager
 {
     /// <summary>
-    /// Looks strings up in one resource table for one culture. TextID = true shows the strings,
-    /// false shows their keys.
+    /// Looks strings up in one resource table for one culture. TextID = true shows the keys of
+    /// the strings, false (the default) shows the strings.
     /// </summary>
     public class BTResourceManager
     {
         private readonly ResourceManager _manager;
-        private bool _textID = true;
+        private bool _textID;
 
         public BTResourceManager(ResourceManager manager, CultureInfo culture)
         {
@@ -29,13 +29,13 @@ namespace calravia.common.ResManager
 
         /// <summary>
         /// The string of key, formatted with args when any are given; the key itself when the
-        /// table lacks it or TextID is false.
+        /// table lacks it or TextID is true.
         /// </summary>
         public string GetString(string key, params object[] args)
         {
             if (key == null)
                 return string.Empty;
-            string text = _textID ? _manager.GetString(key, Culture) : null;
+            string text = _textID ? null : _manager.GetString(key, Culture);
             if (text == null)
                 return key;
             return args == null || args.Length == 0 ? text : string.Format(text, args);
