@@ -540,7 +540,6 @@ Public Class frmACQ
                             Else
                                 lcAnsw = AskDevVersion(VerFw, BuildFw)
                             End If
-                            lcAnsw = AskDevVersion(VerFw, BuildFw)
                             If lcAnsw = enAnswer.CMD_OK Then
                                 'vedi se la versione è ok
                                 If mvar_OperatingMode = 4 Then

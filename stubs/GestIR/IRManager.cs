@@ -169,7 +169,7 @@ namespace GestIR
 
         /// <summary>
         /// Makes the frame to send from a capture: both presses must hold the same valid frame;
-        /// frequency and duty come from ParIn.
+        /// frequency and duty come from ParIn; the frame is handed out in FrameLength bytes.
         /// </summary>
         public enAnswer MakeMap(ref Array ParIn, ref Array RowDataIn, ref Array ParOut, ref Array RowDataOut)
         {
@@ -194,6 +194,7 @@ namespace GestIR
             byte[] map = SimulatedLearner.Params(key, frame);
             map[12] = par[12];
             map[13] = par[13];
+            Array.Resize(ref frame, SimulatedLearner.FrameLength);
             ParOut = map;
             RowDataOut = frame;
             return enAnswer.AnsComplete;

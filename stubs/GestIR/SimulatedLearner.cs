@@ -21,7 +21,10 @@ namespace GestIR
         #region Frame layout
 
         /// <summary>Length of the parameter block.</summary>
-        internal const int ParLength = 16;
+        internal const int ParLength = 32;
+
+        /// <summary>Length of the frame a map hands out.</summary>
+        internal const int FrameLength = 768;
 
         // Timings in units of 50 microseconds.
         private const byte LeaderMark = 180;

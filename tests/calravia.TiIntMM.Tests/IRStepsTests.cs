@@ -8,7 +8,8 @@ using calravia.TiIntMM.IRManagement.Model;
 using calravia.TiIntMM.IRManagement.Service;
 using calravia.TiIntMM.Managers;
 using calravia.TiIntMM.Utility;
-using Microsoft.VisualBasic;
+using Janus.Windows.GridEX;
+using Janus.Windows.UI.CommandBars;
 using Xunit;
 
 // The tests of the configurator drive the one MainForm of the process: one at a time.
@@ -81,14 +82,17 @@ namespace calravia.TiIntMM.Tests
             Click("btnNew", Ui.WorkingMode("radioButton2"), Ui.NewProject("ir", folder));
             Assert.Equal(WizardManager.WizardStep.IRGestManagement, Step());
 
-            // IR Gest: a learned command selected in the catalogue.
-            GestIRlib.IRCommand learned = Learned("Power");
-            Ui.Do(() =>
-            {
-                Collection selection = new Collection();
-                selection.Add(learned);
-                IRGestComponent.GestIrForm.SetIrCommandSelected(selection);
-            });
+            // IR Gest: new type, brand and remote control, whose key Power the library learns
+            // from the simulated learner (device on COM 1), then the command ticked.
+            GestIRlib.frmMain lib = IRGestComponent.GestIrForm;
+            Ui.Do(() => Handler(lib, "nuovoMarche_Click").Invoke(lib, new object[] { null, new CommandEventArgs(null) }),
+                f => { if (f.Name != "frmNew") return false; ((RadioButton)f.Controls.Find("optTypology", true)[0]).Checked = true; return Press("txtNew", "TV " + Guid.NewGuid(), "cmdNext")(f); },
+                Press("txtNew", "Acme", "cmdNext"), Press("txtModel", "TV1", "cmdNext"), Press("txtDescription", "Living room", "cmdNext"),
+                Press("grpStep2", null, "cmdNext"), Ui.Message(DialogResult.OK), Press("txtCommandName", "Power", "cmdNext"),
+                Ui.Message(DialogResult.OK), Ui.Message(DialogResult.OK), Press("txtCommandName", null, "cmdCancel"));
+            GridEX grid = Ui.Get(() => (GridEX)lib.Controls.Find("grdCommand", true)[0]);
+            Guid learned = Ui.Get(() => (Guid)grid.CurrentRow.Cells["ID_COMMAND"].Value);
+            Ui.Do(() => Handler(lib, "grdCommand_RowCheckStateChanged").Invoke(lib, new object[] { grid, new RowCheckStateChangeEventArgs(grid.CurrentRow, RowCheckState.Checked, CheckStateChangeType.ByMouse) }));
             Click("uiButtonNextStep");
             Assert.Equal(WizardManager.WizardStep.IRExitsManagement, Step());
 
@@ -154,9 +158,8 @@ namespace calravia.TiIntMM.Tests
 
             IRProjectData data = Ui.Get(() => IRProjectData.Load(null));
             IRCommandFull cmd = Assert.Single(data.Commands);
-            Assert.Equal(learned.CLID, cmd.ClId);
-            Assert.Equal(Exits.TX2, cmd.Exit);
-            Assert.Equal(learned.Data, cmd.Data);
+            Assert.Equal(new object[] { learned, "Power", Exits.TX2 }, new object[] { cmd.ClId, cmd.Name, cmd.Exit });
+            Assert.Contains(cmd.Data, b => b != 0);
             Sequence seq = Assert.Single(data.Sequences);
             Assert.Equal("Tv on", seq.Name);
             Assert.Equal(200, Assert.Single(seq.Commands).Delay);
@@ -261,9 +264,31 @@ namespace calravia.TiIntMM.Tests
             Assert.Equal((int)ErrorCodes.maxNrOfItemsViolated, ex.ErrorCode);
         }
 
+        private static MethodInfo Handler(object component, string handler)
+        {
+            return component.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance);
+        }
+
         private static void Invoke(object component, string handler)
         {
-            component.GetType().GetMethod(handler, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(component, new object[] { null, EventArgs.Empty });
+            Handler(component, handler).Invoke(component, new object[] { null, EventArgs.Empty });
+        }
+
+        /// <summary>
+        /// The user in a dialog of the catalogue library, once the control shown is visible and the
+        /// button enabled: text typed in the control (when given), then the button pressed after
+        /// the answer, so that the messages it shows are answered in turn.
+        /// </summary>
+        private static Func<Form, bool> Press(string shown, string text, string button)
+        {
+            return f =>
+            {
+                Control[] c = f.Controls.Find(shown, true), b = f.Controls.Find(button, true);
+                if (c.Length == 0 || b.Length == 0 || !c[0].Visible || !b[0].Enabled) return false;
+                if (text != null) c[0].Text = text;
+                f.BeginInvoke((MethodInvoker)((Button)b[0]).PerformClick);
+                return true;
+            };
         }
     }
 }
