@@ -34,7 +34,6 @@ namespace calravia.btgui
         private XmlDocument _guiDoc;
         private List<KeyValuePair<string, bool>> _itemTypes = new List<KeyValuePair<string, bool>>();
         private List<KeyValuePair<string, string>> _sequences = new List<KeyValuePair<string, string>>();
-        private bool _modified;
         // true while the editor is filled from the selection, so that no edit is reported
         private bool _filling;
 
@@ -103,7 +102,6 @@ namespace calravia.btgui
                 _itemTypes = GenericConfXMLReader.GetItemTypes(_configXmlPath);
                 _sequences = _irPresent ? GenericConfXMLReader.GetIRSequences(_confXmlPath) : new List<KeyValuePair<string, string>>();
                 _guiDoc = GenericConfXMLReader.Load(_guiXmlPath);
-                _modified = false;
 
                 comboBoxType.Items.Clear();
                 foreach (KeyValuePair<string, bool> type in _itemTypes)
@@ -149,7 +147,6 @@ namespace calravia.btgui
             if (_guiDoc == null)
                 return;
             _guiDoc.Save(_guiXmlPath);
-            _modified = false;
             _logger.Log("[BTGUI][SaveConf] {0}", _guiXmlPath);
         }
 
@@ -176,12 +173,10 @@ namespace calravia.btgui
         }
 
         /// <summary>
-        /// Leaves the project: the edits not yet saved are written to gui.xml.
+        /// Leaves the project: the edits not saved by SaveConf are dropped.
         /// </summary>
         public void UnInit()
         {
-            if (_modified)
-                SaveConf();
             treeViewGui.Nodes.Clear();
             _guiDoc = null;
         }
@@ -277,7 +272,6 @@ namespace calravia.btgui
 
         private void OnModified(ModificationSource source, XmlElement element)
         {
-            _modified = true;
             if (ProjectModified != null)
                 ProjectModified(this, source, element, true);
         }

@@ -44,7 +44,12 @@ namespace calravia.TiIntMM.Tests
         public void NewThenSaveThenOpen_GivesBackTheProjectAndItsMode()
         {
             string folder = NewFolder();
-            NewProject("radioButton3", "alpha", folder);
+            // An empty name refused first, then the project made.
+            string refused = null;
+            Click("btnMenu");
+            Click("btnNew", Ui.WorkingMode("radioButton3"), Ui.NewProject(string.Empty, folder),
+                Ui.Message(DialogResult.OK, text => refused = text), Ui.NewProject("alpha", folder));
+            Assert.Contains("Nome di progetto non valido", refused);
             Click("uiButtonSave");
             string prjFile = Path.Combine(folder, "alpha", "alpha.mmprj");
             Assert.True(File.Exists(prjFile));

@@ -204,6 +204,7 @@ namespace calravia.TiIntMM.Tests
                     return true;
                 });
             }
+            Click("uiButtonSave");
             IRScenarios read = Ui.Get(() => IRProjectData.Load(null).Scenarios);
             Assert.Equal(new[] { "*0*5*#2##", "*15*07*37##" }, new[] { read[0].Open, read[1].Open });
             Assert.Equal(new[] { "Film", "multimedia", "3" }, new[] { read[0].Name, read[0].Ctx, read[0].Diff });

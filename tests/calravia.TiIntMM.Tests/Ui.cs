@@ -156,7 +156,8 @@ namespace calravia.TiIntMM.Tests
                 if (!(f is calravia.TiIntMM.Utility.NewProject)) return false;
                 f.Controls.Find("textBoxName", true)[0].Text = name;
                 f.Controls.Find("textBoxPath", true)[0].Text = folder;
-                ((Button)f.Controls.Find("buttonOk", true)[0]).PerformClick();
+                // Clicked after this tick: a refusal's message box is then answered by the next ones.
+                f.BeginInvoke((MethodInvoker)((Button)f.Controls.Find("buttonOk", true)[0]).PerformClick);
                 return true;
             };
         }

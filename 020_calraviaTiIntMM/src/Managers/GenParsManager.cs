@@ -19,9 +19,6 @@ namespace calravia.TiIntMM.Managers
 
         private BTGeneralParameters _genPars;
 
-        // true from an edit until the values are written to conf.xml
-        private bool _modified;
-
         public event ProjectModifiedEventHandler ProjectModified;
 
         public GenParsManager(Control parentControl)
@@ -46,20 +43,17 @@ namespace calravia.TiIntMM.Managers
                 Path.Combine(systemFolder, TiIntMMHelper.GenParsConfigFilename),
                 Path.Combine(systemFolder, TiIntMMHelper.ConfFileName),
                 GenericUtility.Lang, GenericUtility.TextID, TiIntMMHelper.MyLogger.GetLevel());
-            _modified = false;
             _genPars.ProjectModified += new calravia.common.GeneralParameters.Gui.PropGrid.Events.ProjectModifiedEventHandler(_genPars_ProjectModified);
         }
 
         /// <summary>
-        /// Leaves the step: the edits not yet saved are written to conf.xml, then the editor is
-        /// removed. A second call does nothing.
+        /// Leaves the step: the editor is removed, the edits not saved by SaveConf with it. A second
+        /// call does nothing.
         /// </summary>
         public void UnInit()
         {
             if (_genPars == null)
                 return;
-            if (_modified)
-                SaveConf();
             _genPars.ProjectModified -= new calravia.common.GeneralParameters.Gui.PropGrid.Events.ProjectModifiedEventHandler(_genPars_ProjectModified);
             _parentControl.Controls.Remove(_genPars);
             _genPars.UnInit();
@@ -74,7 +68,6 @@ namespace calravia.TiIntMM.Managers
 
         private void _genPars_ProjectModified(object sender, object args)
         {
-            _modified = true;
             if (ProjectModified != null)
                 ProjectModified(sender, args);
         }
@@ -85,7 +78,6 @@ namespace calravia.TiIntMM.Managers
         public void SaveConf()
         {
             _genPars.Save();
-            _modified = false;
         }
 
         /// <summary>

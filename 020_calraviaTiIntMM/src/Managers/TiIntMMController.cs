@@ -1019,6 +1019,8 @@ namespace calravia.TiIntMM.Managers
                             return;
                         }
                         calravia.TiIntMM.IRManagement.GUI.IRGestComponent.GestIrForm.GetIrCommandSelected();
+                        // The selection just handed to the step is kept: the next IR steps read it.
+                        _irGestManager.SaveConf();
                     }
                     break;
                 default :

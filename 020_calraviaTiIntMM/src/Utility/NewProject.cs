@@ -91,6 +91,17 @@ namespace calravia.TiIntMM.Utility
             Close();
         }
 
+        /// <summary>
+        /// The refusals' message boxes are owned by the dialog: disposed as it closes, while it is
+        /// whole, not later by the finalizer.
+        /// </summary>
+        protected override void OnFormClosed(FormClosedEventArgs e)
+        {
+            foreach (Form owned in OwnedForms)
+                owned.Dispose();
+            base.OnFormClosed(e);
+        }
+
         private void InitializeComponent()
         {
             this.labelHeader = new Label();

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
-using calravia.common.Exceptions;
 using calravia.TiIntMM.IRManagement.Internationalization;
 using calravia.TiIntMM.IRManagement.Service;
 using calravia.TiIntMM.Managers;
@@ -11,8 +10,8 @@ namespace calravia.TiIntMM.IRManagement.GUI
 {
     /// <summary>
     /// Base of the IR steps' components: each edits the project's IR data, read when the component
-    /// is made and written back to the system folder on every change, and tells its manager that
-    /// the project is modified.
+    /// is made and written back to the system folder by SaveConf, and tells its manager that the
+    /// project is modified.
     /// </summary>
     abstract class IRStepComponent : UserControl
     {
@@ -48,18 +47,10 @@ namespace calravia.TiIntMM.IRManagement.GUI
         protected abstract void CheckStep(List<String> errors);
 
         /// <summary>
-        /// A change made by the user: written, then the project is marked modified.
+        /// A change made by the user: the project is marked modified.
         /// </summary>
         protected void OnModified()
         {
-            try
-            {
-                _data.Save();
-            }
-            catch (BTException ex)
-            {
-                ShowError(ErrorCodesManager.GetErrorMessage(ex, Localize.RM));
-            }
             if (ProjectModified != null)
                 ProjectModified(this, null);
         }
