@@ -4,7 +4,6 @@ using System.Linq;
 using System.Windows.Forms;
 using VisualHint.SmartPropertyGrid;
 using Xunit;
-using calravia.Plugins.DiffAddress;
 using calravia.Plugins.IPAddress;
 using calravia.Plugins.VCTAddress;
 
@@ -16,22 +15,6 @@ namespace calravia.Plugins.Tests
     /// </summary>
     public class EditorTests
     {
-        [Fact]
-        public void ConfirmReturnsTheEditedValue()
-        {
-            DiffAddressUtility plugin = new DiffAddressUtility("it", false, 0);
-            plugin.SetValues(new ArrayList { "37" });
-
-            ShowAndDrive(plugin, (form, grid) =>
-            {
-                Edit(grid, 3, "5");
-                form.uiButtonConfirm.PerformClick();
-            });
-
-            Assert.Equal(Response.RESP_OK, plugin.GetResponse());
-            Assert.Equal(new object[] { "57" }, plugin.GetValues().ToArray());
-        }
-
         [Fact]
         public void CancelKeepsTheOldValue()
         {

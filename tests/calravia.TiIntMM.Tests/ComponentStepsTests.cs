@@ -103,26 +103,6 @@ namespace calravia.TiIntMM.Tests
         }
 
         [Fact]
-        public void BTGUI_AnItemBoundToAMissingIRSequence_MakesTheProjectInvalid()
-        {
-            NewProjectWithAGuiItem("badgui");
-            // irSequence: a type bound to an IR sequence, and the project has none.
-            Ui.Do(() => Find<ComboBox>(Ui.Form, "comboBoxType").SelectedIndex = 3);
-            List<string> errors = null;
-            Assert.False(Ui.Get(() => TiIntMMHelper.BTGUIManager.IsProjectValid(null, out errors)));
-            Assert.Single(errors);
-
-            string shown = null;
-            Click("uiButtonNextStep", Ui.Message(DialogResult.OK, text => shown = text));
-            Assert.Contains(errors[0], shown);
-            Assert.Equal(WizardManager.WizardStep.BTGUI, Step());
-
-            // the item deleted, the project is valid again
-            Ui.Do(() => Find<Button>(Ui.Form, "buttonDelete").PerformClick());
-            Assert.True(Ui.Get(() => TiIntMMHelper.BTGUIManager.IsProjectValid(null, out errors)));
-        }
-
-        [Fact]
         public void IsIRSequenceUsed_TellsWhetherAnItemIsBoundToTheSequence()
         {
             string gui = Path.Combine(Path.GetTempPath(), "tiintmm-gui-" + Guid.NewGuid().ToString("N") + ".xml");

@@ -163,7 +163,7 @@ namespace calravia.TiIntMM.Tests
             Sequence seq = Assert.Single(data.Sequences);
             Assert.Equal("Tv on", seq.Name);
             Assert.Equal(200, Assert.Single(seq.Commands).Delay);
-            Assert.Equal(seq.Id.ToString(), data.TvContext.GetButton(RemoteControlButtonKey.ok).AssociatedSequenceID);
+            Assert.Equal(seq.Id.ToString(), data.TvContext.Buttons.Find(b => b.Key == RemoteControlButtonKey.ok).AssociatedSequenceID);
             // No message on the way, the catalogue's included.
             Assert.Equal(unexpected, Ui.Unexpected.Count);
             // The commands selected again in the catalogue when the step is shown.

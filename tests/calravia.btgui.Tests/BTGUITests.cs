@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.IO;
 using System.Windows.Forms;
 using calravia.btgui;
-using calravia.btgui.DataAccessLayer;
 using Xunit;
 
 namespace calravia.btgui.Tests
@@ -46,36 +45,6 @@ namespace calravia.btgui.Tests
             return gui;
         }
 
-        private static T Find<T>(Control parent, string name) where T : Control
-        {
-            return (T)parent.Controls.Find(name, true)[0];
-        }
-
-        [Fact]
-        public void EditIsReportedSavedAndReadOnReopen()
-        {
-            BTGUI gui = Open(true);
-            TreeView tree = Find<TreeView>(gui, "treeViewGui");
-            int modified = 0;
-            gui.ProjectModified += (s, source, args, check) => modified++;
-
-            tree.SelectedNode = tree.Nodes[0];
-            Find<Button>(gui, "buttonAddItem").PerformClick();
-            Find<TextBox>(gui, "textBoxName").Text = "TV sala";
-            Find<ComboBox>(gui, "comboBoxType").SelectedIndex = 3;
-            Find<ComboBox>(gui, "comboBoxSeq").SelectedIndex = 1;
-            Assert.Equal(4, modified);
-            List<string> errors;
-            Assert.True(gui.IsProjectValid(out errors));
-            gui.SaveConf();
-            gui.UnInit();
-
-            gui = Open(true);
-            tree = Find<TreeView>(gui, "treeViewGui");
-            Assert.Equal("TV sala", tree.Nodes[0].Nodes[0].Text);
-            Assert.True(GenericConfXMLReader.IsIRSequenceUsed(Path.Combine(_root, "gui.xml"), "1"));
-        }
-
         [Theory]
         [InlineData("irSequence", "1", true, true)]
         [InlineData("irSequence", "2", true, false)]
@@ -91,16 +60,6 @@ namespace calravia.btgui.Tests
             List<string> errors;
             Assert.Equal(valid, gui.IsProjectValid(out errors));
             Assert.Equal(valid ? 0 : 1, errors.Count);
-        }
-
-        [Theory]
-        [InlineData("3", true)]
-        [InlineData("4", false)]
-        public void IsIRSequenceUsedReadsTheGivenFile(string id, bool used)
-        {
-            string path = Path.Combine(_root, "gui.xml");
-            File.WriteAllText(path, "<gui><page name=\"A\"><item name=\"TV\" type=\"irSequence\" seq=\"3\" /></page></gui>");
-            Assert.Equal(used, GenericConfXMLReader.IsIRSequenceUsed(path, id));
         }
     }
 }

@@ -17,8 +17,6 @@ namespace calravia.TiIntMM.IRManagement.Model
         #region Public Properties
         public ContextType ContextType { get { return _contextType; } }
 
-        public bool IsMandatory { get { return _isMandatory; } }
-
         /// <summary>
         /// One binding per offered button, in the order the context registers them; a button
         /// without a sequence has an empty sequence ID.
@@ -40,18 +38,5 @@ namespace calravia.TiIntMM.IRManagement.Model
             }
         }
         #endregion
-
-        /// <summary>
-        /// The binding of the given button, null when the context does not offer it.
-        /// </summary>
-        internal RemoteControlButtonInst GetButton(RemoteControlButtonKey key)
-        {
-            foreach (RemoteControlButtonInst button in Buttons)
-            {
-                if (button.Key == key)
-                    return button;
-            }
-            return null;
-        }
     }
 }
