@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using calravia.TiIntMM.Managers;
@@ -32,12 +33,61 @@ namespace calravia.TiIntMM.Tests
         }
 
         /// <summary>
+        /// Picks a command of the Info menu, answering the dialogs it opens.
+        /// </summary>
+        private static void Command(string key, params Func<Form, bool>[] answers)
+        {
+            MethodInfo command = typeof(MainForm).GetMethod("uiCommandManager_CommandClick", BindingFlags.NonPublic | BindingFlags.Instance);
+            Ui.Do(() => command.Invoke(Ui.Form, new object[] { null, new CommandEventArgs(new UICommand(key)) }), answers);
+        }
+
+        /// <summary>
         /// Home, then New: the start menu holds the New button.
         /// </summary>
         private static void NewProject(string radioButton, string name, string folder)
         {
             Click("btnMenu");
             Click("btnNew", Ui.WorkingMode(radioButton), Ui.NewProject(name, folder));
+        }
+
+        [Fact]
+        public void Start_ShowsTheSplashThenTheStartMenu()
+        {
+            Assert.NotNull(Ui.Form);
+            Assert.Equal(new[] { "Splash", "MainForm: Menu iniziale" }, Ui.Shown);
+        }
+
+        [Fact]
+        public void Info_ShowsTheSplashUntilClicked()
+        {
+            string[] seen = null;
+            int ticks = 0;
+            Command("info", f =>
+            {
+                // Past the start splash's two seconds it is still open.
+                if (!(f is Splash) || ticks++ < 25) return false;
+                seen = new[] { "labelName", "labelVersion", "labelStatus" }.Select(n => f.Controls[n].Text).ToArray();
+                typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(f.Controls["labelName"], new object[] { EventArgs.Empty });
+                return true;
+            });
+            Assert.Equal(new[] { "TiIntMM", "Versione 1.0.0", "" }, seen);
+        }
+
+        [Fact]
+        public void Language_ChangesTheCaptions()
+        {
+            Func<string, Func<Form, bool>> choose = language => f =>
+            {
+                if (!(f is ChooseLanguage)) return false;
+                ((ListBox)f.Controls.Find("listBoxLanguages", true)[0]).SelectedItem = language;
+                ((Button)f.Controls.Find("buttonOk", true)[0]).PerformClick();
+                return true;
+            };
+            Func<string> exit = () => Ui.Get(() => Ui.Form.Controls.Find("uiButtonExit", true)[0].Text);
+            Command("language", choose("English"));
+            Assert.Equal("Exit", exit());
+            Command("language", choose("Italiano"));
+            Assert.Equal("Esci", exit());
         }
 
         [Fact]
@@ -82,8 +132,7 @@ namespace calravia.TiIntMM.Tests
         public void DefaultFolder_IsProposedByTheNextNew()
         {
             string folder = NewFolder();
-            MethodInfo command = typeof(MainForm).GetMethod("uiCommandManager_CommandClick", BindingFlags.NonPublic | BindingFlags.Instance);
-            Ui.Do(() => command.Invoke(Ui.Form, new object[] { null, new CommandEventArgs(new UICommand("defaultFolder")) }), f =>
+            Command("defaultFolder", f =>
             {
                 if (!(f is DefaultFolder)) return false;
                 f.Controls.Find("editBoxFilePath", true)[0].Text = folder;

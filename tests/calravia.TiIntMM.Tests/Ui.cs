@@ -4,12 +4,12 @@ using System.IO;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
-using calravia.common.ResManager;
+using calravia.TiIntMM.Managers;
 
 namespace calravia.TiIntMM.Tests
 {
     /// <summary>
-    /// Test helper: the configurator started as Program starts it, on its own UI thread, and the
+    /// Test helper: the configurator started by its own Program.Main, on a UI thread of its own, and the
     /// modal dialogs it opens answered in order by the handlers given to Answer.
     /// </summary>
     internal static class Ui
@@ -31,41 +31,62 @@ namespace calravia.TiIntMM.Tests
             }
         }
 
+        /// <summary>
+        /// What the start showed, in order: each form's name, the main form's with the title of its page.
+        /// </summary>
+        public static readonly List<string> Shown = new List<string>();
+
+        /// <summary>
+        /// Program.Main on a UI thread of its own, as at a first start (no language kept in the
+        /// user ini); ready once the main form it runs is shown.
+        /// </summary>
         private static void Start()
         {
+            new AMS.Profile.Ini(Path.Combine(AppFolderManager.GetFolder(FolderType.iniFolder), ConfiguratorAttributes.SoftwareName + ".ini")).SetValue("Utility", "Language", null);
             Exception error = null;
             ManualResetEvent ready = new ManualResetEvent(false);
             Thread thread = new Thread(() =>
             {
+                System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer();
+                timer.Interval = 100;
+                timer.Tick += Tick;
+                timer.Start();
+                List<Form> seen = new List<Form>();
+                EventHandler idle = null;
+                idle = (s, e) =>
+                {
+                    foreach (Form f in Application.OpenForms)
+                    {
+                        if (!f.Visible || seen.Contains(f))
+                            continue;
+                        seen.Add(f);
+                        if (!(f is MainForm))
+                        {
+                            Shown.Add(f.Name);
+                            continue;
+                        }
+                        Shown.Add(f.Name + ": " + f.Controls.Find("tabControlMain", true)[0].Controls[0].Text);
+                        _form = (MainForm)f;
+                        Application.Idle -= idle;
+                        ready.Set();
+                    }
+                };
+                Application.Idle += idle;
                 try
                 {
-                    // Program.InitApplication without its language step: under the runner there
-                    // is no entry assembly to take the string table from, the program gives it.
-                    GenericUtility.InitApplication();
-                    GenericUtility.IniUser = new AMS.Profile.Ini(Path.Combine(Path.GetTempPath(), "tiintmm-tests.ini"));
-                    GenericUtility.Lang = "it";
-                    GenericUtility.RM = LanguageManager.InitLanguage("it", typeof(MainForm).Assembly, null);
-                    _form = new MainForm();
-                    System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer();
-                    timer.Interval = 100;
-                    timer.Tick += Tick;
-                    timer.Start();
-                    EventHandler idle = null;
-                    idle = (s, e) => { Application.Idle -= idle; ready.Set(); };
-                    Application.Idle += idle;
+                    typeof(MainForm).Assembly.EntryPoint.Invoke(null, new object[] { new string[0] });
                 }
                 catch (Exception e)
                 {
                     error = e;
                     ready.Set();
-                    return;
                 }
-                Application.Run(_form);
             });
             thread.SetApartmentState(ApartmentState.STA);
             thread.IsBackground = true;
             thread.Start();
-            ready.WaitOne();
+            if (!ready.WaitOne(TimeSpan.FromSeconds(60)))
+                throw new TimeoutException("the main form did not show");
             if (error != null)
                 throw new Exception("start failed", error);
         }

@@ -21,13 +21,13 @@ namespace calravia.common.ResManager
 
         /// <summary>
         /// The program's table: the assembly langDllPrefix.dll beside the program when there is one,
-        /// else the program itself (the caller's assembly where there is no entry assembly); its base name
-        /// is langDllPrefix.
+        /// else the program itself, the assembly that asks (under a host the entry assembly is the host's);
+        /// its base name is langDllPrefix.
         /// </summary>
         public static BTResourceManager InitLanguage(string lang, string langDllPrefix)
         {
             string dll = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, langDllPrefix + ".dll");
-            Assembly assembly = File.Exists(dll) ? Assembly.LoadFrom(dll) : (Assembly.GetEntryAssembly() ?? Assembly.GetCallingAssembly());
+            Assembly assembly = File.Exists(dll) ? Assembly.LoadFrom(dll) : Assembly.GetCallingAssembly();
             return InitLanguage(lang, assembly, langDllPrefix);
         }
     }
