@@ -22,25 +22,25 @@ Public Class DeviceJobsTests
     Private NotInheritable Class LearnedRemote
         Implements IDisposable
 
-        Public ReadOnly Main As New frmMain
+        Public ReadOnly Main As New GestIRlib.frmMain
         Public ReadOnly IdRemote As Guid
         Private ReadOnly _host As New Form
         Private ReadOnly _idType As Guid = Guid.NewGuid
         Private ReadOnly _idBrand As Guid = Guid.NewGuid
 
         Public Sub New()
-            Main.OperatingMode = frmMain.enModeType.Test
+            Main.OperatingMode = GestIRlib.frmMain.enModeType.Test
             _host.Controls.Add(Main)
             ' Loaded as the host's Show loads it, without creating the window.
-            Using New UserRobot(Sub(f) f.Close())
-                UserRobot.Invoke(Main, "main_Load", Main, EventArgs.Empty)
+            Using New User(DialogResult.OK)
+                User.Invoke(Main, "main_Load", Main, EventArgs.Empty)
             End Using
             Call New ANA_TYPE_DEVICETableAdapter With {.Connection = ModGen.glCNN}.Insert(_idType, "TV " & _idType.ToString)
             Call New ANA_BRANDTableAdapter With {.Connection = ModGen.glCNN}.Insert(_idBrand, "Acme", _idType)
             ModGen.glID_BRAND = _idBrand
             Dim model As String = "RC " & _idBrand.ToString
-            Using New UserRobot(Sub(f) PlayAcquisition(DirectCast(f, frmACQ), model))
-                UserRobot.Invoke(Main, "GoACQ", False)
+            Using New User(DialogResult.OK, Sub(f) PlayAcquisition(DirectCast(f, frmACQ), model))
+                User.Invoke(Main, "GoACQ", False)
             End Using
             Dim table As New TiTotalIRDataSet.ANA_REMOTE_COMMANDDataTable
             Call New ANA_REMOTE_COMMANDTableAdapter With {.Connection = ModGen.glCNN}.FillByID_BRAND(table, _idBrand)
@@ -59,16 +59,16 @@ Public Class DeviceJobsTests
 
     ''' <summary>The user in the acquisition wizard: model, description, carrier, then POWER.</summary>
     Private Shared Sub PlayAcquisition(ByVal acq As frmACQ, ByVal model As String)
-        If UserRobot.Ctl(acq, "grpStep0").Visible Then
-            UserRobot.Ctl(acq, "txtModel").Text = model
+        If User.Ctl(acq, "grpStep0").Visible Then
+            User.Ctl(acq, "txtModel").Text = model
             acq.NextStep()
-        ElseIf UserRobot.Ctl(acq, "grpStep1").Visible Then
-            UserRobot.Ctl(acq, "txtDescription").Text = "Living room"
+        ElseIf User.Ctl(acq, "grpStep1").Visible Then
+            User.Ctl(acq, "txtDescription").Text = "Living room"
             acq.NextStep()
         ElseIf acq.myCMDs.Any(Function(c) c.Valid) Then
-            DirectCast(UserRobot.Ctl(acq, "cmdCancel"), Button).PerformClick()
-        ElseIf UserRobot.Ctl(acq, "txtCommandName").Visible Then
-            UserRobot.Ctl(acq, "txtCommandName").Text = "POWER"
+            DirectCast(User.Ctl(acq, "cmdCancel"), Button).PerformClick()
+        ElseIf User.Ctl(acq, "txtCommandName").Visible Then
+            User.Ctl(acq, "txtCommandName").Text = "POWER"
             acq.NextStep()
         Else
             acq.NextStep()
@@ -79,16 +79,16 @@ Public Class DeviceJobsTests
     ''' The user picks the remote and its command and presses TRY; returns what frmTest shows once
     ''' it has sent.
     ''' </summary>
-    Private Shared Function TryCommand(ByVal main As frmMain) As String
+    Private Shared Function TryCommand(ByVal main As GestIRlib.frmMain) As String
         Dim shown As String = Nothing
-        Dim grid As GridEX = DirectCast(UserRobot.Member(main, "grdCommand"), GridEX)
-        DirectCast(UserRobot.Member(main, "grdRemoteCommand"), GridEX).Row = 0
+        Dim grid As GridEX = DirectCast(User.Member(main, "grdCommand"), GridEX)
+        DirectCast(User.Member(main, "grdRemoteCommand"), GridEX).Row = 0
         grid.Row = 0
-        Using New UserRobot(Sub(f)
-                                shown = UserRobot.Ctl(f, "lblResult").Text
-                                DirectCast(UserRobot.Ctl(f, "cmdClose"), Button).PerformClick()
-                            End Sub)
-            UserRobot.Invoke(main, "grdCommand_ColumnButtonClick", grid, New ColumnActionEventArgs(New GridEXColumn With {.Key = "TRY"}))
+        Using New User(DialogResult.OK, Sub(f)
+                                            shown = User.Ctl(f, "lblResult").Text
+                                            DirectCast(User.Ctl(f, "cmdClose"), Button).PerformClick()
+                                        End Sub)
+            User.Invoke(main, "grdCommand_ColumnButtonClick", grid, New ColumnActionEventArgs(New GridEXColumn With {.Key = "TRY"}))
         End Using
         Return shown
     End Function
@@ -130,7 +130,7 @@ Public Class DeviceJobsTests
     Public Sub Try_PortClosed_ShowsPortError()
         Using learned As New LearnedRemote
             Environment.SetEnvironmentVariable("GESTIR_SIM_COMPORT", CStr(ModGen.glCommPort + 1))
-            Dim notOpen As Object = UserRobot.Member(GetType(ModGen).Assembly.GetType("GestIRlib.My.Resources.Resources"), "NOTOPENPORT")
+            Dim notOpen As Object = User.Member(GetType(ModGen).Assembly.GetType("GestIRlib.My.Resources.Resources"), "NOTOPENPORT")
             Assert.Equal(CStr(notOpen), TryCommand(learned.Main))
         End Using
     End Sub
