@@ -51,9 +51,6 @@ namespace GestIR
 
         public int ObjectType { get; set; }
 
-        /// <summary>Key name of the last frame the device sent (empty before any).</summary>
-        public string LastSent { get; private set; } = "";
-
         #endregion
 
         #region Port
@@ -294,7 +291,6 @@ namespace GestIR
 
         private void Send(string key)
         {
-            LastSent = key;
             Write("Sent " + key);
         }
 

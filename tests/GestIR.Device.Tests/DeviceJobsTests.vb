@@ -118,8 +118,9 @@ Public Class DeviceJobsTests
     <Fact>
     Public Sub Try_SendsStoredCommand_AnsweredComplete()
         Using learned As New LearnedRemote
-            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), TryCommand(learned.Main))
-            Assert.Equal("POWER", ModGen.IRManager.LastSent)
+            Dim shown As String = Nothing
+            Assert.Equal({"POWER"}, User.Sent(Sub() shown = TryCommand(learned.Main)))
+            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), shown)
         End Using
     End Sub
 

@@ -113,4 +113,25 @@ Friend NotInheritable Class User
         _timer.Stop()
         _timer.Dispose()
     End Sub
+
+    ''' <summary>
+    ''' The keys the IR device sends while act runs, read from its log as the programs' /LOG writes it.
+    ''' </summary>
+    Public Shared Function Sent(ByVal act As Action) As String()
+        Dim log As New IO.StringWriter
+        Dim listener As New Diagnostics.TextWriterTraceListener(log)
+        Dim logOn As Boolean = GestIRlib.ModGen.glLog
+        Diagnostics.Trace.Listeners.Add(listener)
+        GestIRlib.ModGen.glLog = True
+        GestIRlib.ModGen.IRManager.Log = True
+        Try
+            act()
+        Finally
+            Diagnostics.Trace.Listeners.Remove(listener)
+            GestIRlib.ModGen.glLog = logOn
+            GestIRlib.ModGen.IRManager.Log = logOn
+        End Try
+        Return log.ToString().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).
+            Where(Function(l) l.StartsWith("GestIR: Sent ")).Select(Function(l) l.Substring(13).Trim()).ToArray()
+    End Function
 End Class

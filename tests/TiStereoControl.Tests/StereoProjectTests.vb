@@ -161,12 +161,11 @@ Public Class StereoProjectTests
 
             Dim ir As GestIR.IRManager = ModGen.IRManager
             Assert.True(ir.OpenComm())
-            Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(1, 1, 2, 0))
-            Assert.Equal("VOL_UP", ir.LastSent)
-            Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(4, 2, 1, 0))
-            Assert.Equal("PLAY", ir.LastSent)
-            Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(3, 2, 1, 0))
-            Assert.Equal("NEXT", ir.LastSent)
+            Assert.Equal({"POWER", "VOL_UP", "PLAY", "NEXT"}, User.Sent(Sub()
+                                                                  Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(1, 1, 2, 0))
+                                                                  Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(4, 2, 1, 0))
+                                                                  Assert.Equal(GestIR.enAnswer.AnsComplete, ir.ReqTestCmdExt(3, 2, 1, 0))
+                                                              End Sub))
             ir.CloseComm()
         Finally
             host.Dispose()
@@ -211,14 +210,15 @@ Public Class StereoProjectTests
             Next
 
             Dim shown As String = Nothing
-            Using New User(DialogResult.Yes, Sub(f)
-                                                 shown = f.Controls.Find("lblResult", True)(0).Text
-                                                 f.Close()
-                                             End Sub)
-                User.Invoke(main, "cmdTestEventi_Click", Nothing, Nothing)
-            End Using
+            Assert.Equal({"POWER", "VOL_UP"}, User.Sent(Sub()
+                                                            Using New User(DialogResult.Yes, Sub(f)
+                                                                                                 shown = f.Controls.Find("lblResult", True)(0).Text
+                                                                                                 f.Close()
+                                                                                             End Sub)
+                                                                User.Invoke(main, "cmdTestEventi_Click", Nothing, Nothing)
+                                                            End Using
+                                                        End Sub))
             Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), shown)
-            Assert.Equal("VOL_UP", ModGen.IRManager.LastSent)
         Finally
             host.Dispose()
         End Try
