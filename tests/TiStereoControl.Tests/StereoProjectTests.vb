@@ -140,6 +140,18 @@ Public Class StereoProjectTests
         End Try
     End Sub
 
+    ''' <summary>The result frmTest shows for the handler's download or event test, answered Yes.</summary>
+    Private Shared Function Played(ByVal main As GestIRlib.frmMain, ByVal handler As String) As String
+        Dim shown As String = Nothing
+        Using New User(DialogResult.Yes, Sub(f)
+                                             shown = f.Controls.Find("lblResult", True)(0).Text
+                                             f.Close()
+                                         End Sub)
+            User.Invoke(main, handler, Nothing, Nothing)
+        End Using
+        Return shown
+    End Function
+
     ''' <summary>
     ''' Download to the controller (dwnctrl, Yes): frmTest stores every event's commands in the
     ''' device, which then plays the ON event and source 2's command event.
@@ -150,14 +162,7 @@ Public Class StereoProjectTests
         Dim main As GestIRlib.frmMain = Start(host)
         Try
             MakeProject(main)
-            Dim shown As String = Nothing
-            Using New User(DialogResult.Yes, Sub(f)
-                                                 shown = f.Controls.Find("lblResult", True)(0).Text
-                                                 f.Close()
-                                             End Sub)
-                User.Invoke(main, "dwnctrl_Click", Nothing, Nothing)
-            End Using
-            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), shown)
+            Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), Played(main, "dwnctrl_Click"))
 
             Dim ir As GestIR.IRManager = ModGen.IRManager
             Assert.True(ir.OpenComm())
@@ -210,14 +215,7 @@ Public Class StereoProjectTests
             Next
 
             Dim shown As String = Nothing
-            Assert.Equal({"POWER", "VOL_UP"}, User.Sent(Sub()
-                                                            Using New User(DialogResult.Yes, Sub(f)
-                                                                                                 shown = f.Controls.Find("lblResult", True)(0).Text
-                                                                                                 f.Close()
-                                                                                             End Sub)
-                                                                User.Invoke(main, "cmdTestEventi_Click", Nothing, Nothing)
-                                                            End Using
-                                                        End Sub))
+            Assert.Equal({"POWER", "VOL_UP"}, User.Sent(Sub() shown = Played(main, "cmdTestEventi_Click")))
             Assert.Equal(ModGen.MakeMSGERR(GestIR.enAnswer.AnsComplete), shown)
         Finally
             host.Dispose()
