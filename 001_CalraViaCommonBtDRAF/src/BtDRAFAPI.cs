@@ -117,6 +117,7 @@ namespace CalraVia.Common.BtDRAF
         DeviceFinderCallback glUPNPFinderCallback;
         static Boolean glSearchCompleted = true;
         int glFindData;
+        object glSyncRoot = new Object();
 
         #endregion
 
@@ -304,7 +305,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPFinderCb_DeviceAdded(object sender, IUPnPDevice e)
         {
-            object o = new Object();
+            object o = glSyncRoot;
             Monitor.Enter(o);
             try
             {
@@ -339,7 +340,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPFinderCb_DeviceRemoved(object sender, DeviceFinderArgs e)
         {
-            object o = new Object();
+            object o = glSyncRoot;
             Monitor.Enter(o);
             try
             {
@@ -377,7 +378,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPServiceInstanceDiedForward(string udn, string serviceID)
         {
-            object o = new Object();
+            object o = glSyncRoot;
             Monitor.Enter(o);
 
             try
@@ -414,7 +415,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPStateVariableChangedForward(string udn, string serviceID, string varName, string varValue)
         {
-            object o = new Object();
+            object o = glSyncRoot;
             Monitor.Enter(o);
 
             try
@@ -432,7 +433,11 @@ namespace CalraVia.Common.BtDRAF
                 }
 
                 string[] param = { udn, serviceID, varName, varValue };
-                DataRow dr = glServiceTable.Rows.Add(param);
+                DataRow dr = glServiceTable.Rows.Find(new object[] { udn, serviceID, varName });
+                if (dr != null)
+                    dr[glServColValue] = varValue;
+                else
+                    dr = glServiceTable.Rows.Add(param);
                 XmlElement elt = glXmlDataConverter.GetElementFromRow(dr);
 
                 if (VarChanged != null)
@@ -496,7 +501,8 @@ namespace CalraVia.Common.BtDRAF
 
                 ipAddr = ipAddr.Replace("http://", String.Empty);
                 ipAddr = ipAddr.Replace("/", String.Empty);
-                ipAddr = ipAddr.Substring(0, ipAddr.IndexOf(':'));
+                if (ipAddr.IndexOf(':') >= 0)
+                    ipAddr = ipAddr.Substring(0, ipAddr.IndexOf(':'));
 
                 if (!IsUPNPBtDevice(doca.GetDocumentURL()))
                 {
@@ -744,16 +750,6 @@ namespace CalraVia.Common.BtDRAF
             //Proxy call
             if (UPnPStateVariableChanged != null)
                 UPnPStateVariableChanged(this, pus, pcwszStateVarName, vaValue, UDN);
-
-            try
-            {
-                //release the com object
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pus);
-            }
-            catch (Exception)
-            {
-                throw;
-            }
         }
 
 
@@ -785,16 +781,6 @@ namespace CalraVia.Common.BtDRAF
         public void StateVariableChanged(IUPnPService pus, string pcwszStateVarName, object vaValue)
         {
             OnStateVariableChanged(pus, pcwszStateVarName, vaValue);
-
-            //release the com object
-            try
-            {
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(pus);
-            }
-            catch (Exception)
-            {
-                throw;
-            }
         }
 
         public void ServiceInstanceDied(IUPnPService pus)
