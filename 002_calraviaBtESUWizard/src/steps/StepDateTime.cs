@@ -79,13 +79,16 @@ namespace calravia.BtESUWizard.steps
         /// <returns>Se la validazione ha avuto esito positivo</returns>
         public bool Validate()
         {
-            // Validation always succeeds. The date and zone are copied to the shared parameters on
-            // every call.
+            // Validation always succeeds. The date is copied to the shared parameters on every call,
+            // and the zone only when an entry is selected.
             WizardParameter.DeviceDateTime = calendarComboTmstDevice.Value;
 
-            string val = ConvertIndexToValue(comboBoxGMT.SelectedIndex);
+            if (comboBoxGMT.SelectedIndex >= 0)
+            {
+                string val = ConvertIndexToValue(comboBoxGMT.SelectedIndex);
 
-            WizardParameter.TimeZone = val;
+                WizardParameter.TimeZone = val;
+            }
             
             return true;
         }
