@@ -208,7 +208,7 @@ namespace calravia.BtESUWizard.steps
             this.editBoxFileFW.AutoScrollMargin = new System.Drawing.Size(0, 0);
             this.editBoxFileFW.AutoScrollMinSize = new System.Drawing.Size(0, 0);
             this.editBoxFileFW.Location = new System.Drawing.Point(6, 138);
-            this.editBoxFileFW.MaxLength = 50;
+            this.editBoxFileFW.MaxLength = 0;
             this.editBoxFileFW.Name = "editBoxFileFW";
             this.editBoxFileFW.Size = new System.Drawing.Size(349, 22);
             this.editBoxFileFW.TabIndex = 21;
