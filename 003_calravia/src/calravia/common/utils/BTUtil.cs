@@ -952,14 +952,14 @@ namespace calravia.common.utils
             }
             using (Image img = Image.FromFile(fileName))
             {
-                using (Stream stream = new MemoryStream())
-                {
-                    // The image is re-encoded as PNG whatever the source format was. A missing
-                    // file returns null instead of throwing.
-                    img.Save(stream, ImageFormat.Png);
-                    Image i = Image.FromStream(stream);
-                    return i;
-                }
+                // The image is re-encoded as PNG whatever the source format was. A missing
+                // file returns null instead of throwing. The stream stays open for the
+                // lifetime of the returned image.
+                Stream stream = new MemoryStream();
+                img.Save(stream, ImageFormat.Png);
+                stream.Position = 0;
+                Image i = Image.FromStream(stream);
+                return i;
             }
         }
 
@@ -984,11 +984,10 @@ namespace calravia.common.utils
         public static System.Drawing.Image ByteArrayToImg(byte[] myByteArray)
         {
             System.Drawing.Image returnImage = null;
-            using (MemoryStream ms = new MemoryStream(myByteArray, 0, myByteArray.Length))
-            {
-                ms.Write(myByteArray, 0, myByteArray.Length);
-                returnImage = Image.FromStream(ms, true);
-            }
+            MemoryStream ms = new MemoryStream(myByteArray, 0, myByteArray.Length);
+            ms.Write(myByteArray, 0, myByteArray.Length);
+            ms.Position = 0;
+            returnImage = Image.FromStream(ms, true);
 
             return returnImage;
         }
