@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Security;
 using System.Windows.Forms;
 using System.Xml;
 
@@ -268,9 +269,8 @@ namespace calravia.common.utils
                 // anyway, so the recorded dimsum never includes the descriptor.
                 long dirSize = DirSize(dst);
 
-                // Values go into the template unescaped, so a '<' or '&' in any field makes
-                // LoadXml throw. That is reported as an internal error.
-                xmlToAdd = string.Format(xmlToAdd,extraInfo.Id,extraInfo.Dir,extraInfo.Name,extraInfo.Type,dirSize,extraInfo.Ver,extraInfo.SwName,extraInfo.SwVer);
+                // Values are XML-escaped before they go into the template.
+                xmlToAdd = string.Format(xmlToAdd,SecurityElement.Escape(extraInfo.Id),SecurityElement.Escape(extraInfo.Dir),SecurityElement.Escape(extraInfo.Name),SecurityElement.Escape(extraInfo.Type),dirSize,SecurityElement.Escape(extraInfo.Ver),SecurityElement.Escape(extraInfo.SwName),SecurityElement.Escape(extraInfo.SwVer));
 
                 XmlDocument xmlInfo = new XmlDocument();
                 xmlInfo.LoadXml(xmlToAdd);
