@@ -90,8 +90,8 @@ namespace calravia.Plugins.CondTime
             // Ids restart at zero because the grid is cleared and rebuilt from scratch.
             Id = 0;
             Clear();
-            // The item list is passed as null, so the existing list is kept, but the value read
-            // from element 0 of it will then throw.
+            // The item list is passed as null, so the existing list is kept and element 0 of it
+            // supplies the value.
             Populate(null, null, focusIndex);
 
         }
@@ -139,7 +139,7 @@ namespace calravia.Plugins.CondTime
                 subProp = AppendManagedProperty(RootEnum, Id++,
                             CondTimeUtility.RM.GetString("clock"),
                             typeof(DateTime),
-                            ((CondTimeItem)tmpPluginsItemList[0]).ValueParser.Value,
+                            ((CondTimeItem)_tmpItemList[0]).ValueParser.Value,
                             CondTimeUtility.RM.GetString("clockDesc"));
                 // The tag marks this property as accepted by the host grid.
                 subProp.Property.Tag = "OK";
