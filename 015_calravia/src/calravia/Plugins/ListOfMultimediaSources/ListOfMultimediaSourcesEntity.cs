@@ -131,7 +131,7 @@ namespace calravia.Plugins.ListOfMultimediaSources {
 				string irSource =	"<item>"+
 									string.Format(" <cid>{0}</cid>", _irSource.Cid)+
 									string.Format(" <id>{0}</id>", _irSource.Id)+
-									string.Format(" <descr>{0}</descr>", _irSource.Descr)+
+									string.Format(" <descr>{0}</descr>", System.Security.SecurityElement.Escape(_irSource.Descr))+
 									string.Format(" <irpause>{0}</irpause>", _irSource.Irpause)+
 									string.Format(" <irplay>{0}</irplay>", _irSource.Irplay)+
 									string.Format(" <iron>{0}</iron>", _irSource.Iron)+
@@ -141,14 +141,14 @@ namespace calravia.Plugins.ListOfMultimediaSources {
 			}
 
 			// Every source becomes an item whose id and cid depend only on its type, Radio or
-			// anything else, with its address as the where value. Values are inserted without XML
-			// escaping.
+			// anything else, with its address as the where value. The description is XML-escaped;
+			// the other values are inserted as they are.
 			foreach (ListOfSourcesEntity item in _listOfSourcesArray) {
 				string source = 
 					"<item>"+
 					(string.Format(" <id>{0}</id>", (item.Type == ListOfSourcesType.Radio ? "17" : "16")))+
 					(string.Format(" <cid>{0}</cid>", (item.Type == ListOfSourcesType.Radio ? "6002" : "6001")))+
-					(string.Format(" <descr>{0}</descr>", item.Descr))+
+					(string.Format(" <descr>{0}</descr>", System.Security.SecurityElement.Escape(item.Descr)))+
 					(string.Format(" <where>{0}</where>", item.AddressValue))+
 					"</item>";
 
