@@ -50,9 +50,14 @@ namespace calravia.Plugins.ListOfMultimediaSources {
 		/// Ritorna il listOfMultimediaSources
 		/// </summary>
 		public ListOfMultimediaSourcesEntity ListOfMultimediaSources {
-			// Setting a new entity leaves the item list unchanged, so the next read overwrites the
-			// new entity's sources with the current items.
-			set {_listOfMultimediaSourcesEntity = value;}
+			// Setting a new entity rebuilds the item list from the new entity's sources.
+			set {
+				_listOfMultimediaSourcesEntity = value;
+				_listOfSourcesItemArray.Clear();
+				foreach (ListOfSourcesEntity item in value.ListOfSourcesArray) {
+					_listOfSourcesItemArray.Add(new ListOfSourcesItem(item));
+				}
+			}
 			get {
 				// Each read replaces the entity's list with the wrappers' current entities, so
 				// edits made through GetListOfSourcesArray show up here.
