@@ -50,13 +50,13 @@ namespace calravia.Plugins.ListOfSources
 		public string ToXml()
 		{
 			// Radio writes id 17 and cid 6002, anything else writes 16 and 6001; ids must match
-			// radioID and auxID read back in SetXmlData. Descr and address are not XML-escaped.
+			// radioID and auxID read back in SetXmlData. Descr and address are XML-escaped.
 			return String.Concat(new String[]{
 				"<item>",
 				String.Format(" <id>{0}</id>", (_type==ListOfSourcesType.Radio)?17:16),
 				String.Format(" <cid>{0}</cid>", (_type==ListOfSourcesType.Radio)?6002:6001),
-				String.Format(" <descr>{0}</descr>", _descr),
-				String.Format(" <where>{0}</where>", _addressValue),
+				String.Format(" <descr>{0}</descr>", System.Security.SecurityElement.Escape(_descr)),
+				String.Format(" <where>{0}</where>", System.Security.SecurityElement.Escape(_addressValue)),
 				"</item>"});
 		}
 	}
