@@ -57,9 +57,8 @@ namespace calravia.Plugins.ListOfSources
 		{
 			bool isTypeValid =  true;
 			bool isAddressValueValid = true;
-			// A null description throws here because Length is read after the Empty comparison
-			// passes.
-			bool isDescrValid = (_listOfSourcesEntity.Descr != string.Empty &&  _listOfSourcesEntity.Descr.Length <=20) ? true: false;
+			// A null description is reported as invalid before Length is read.
+			bool isDescrValid = (!string.IsNullOrEmpty(_listOfSourcesEntity.Descr) &&  _listOfSourcesEntity.Descr.Length <=20) ? true: false;
 
 			try
 			{
