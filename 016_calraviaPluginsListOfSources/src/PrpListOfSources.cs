@@ -303,11 +303,12 @@ namespace calravia.Plugins.ListOfSources
 					int index = (id-int.Parse(mode))/10;
 					_tmpItemList.RemoveAt(index);
 					// ElementNumber still holds the count before removal, so this targets the
-					// address of the item that is now last; with one item left before removal it
-					// gives -18.
-					int focusIndex = 10 * (ElementNumber - 2) + 2;
+					// address of the item that is now last; when no item is left it targets the
+					// root category (id 0).
+					int focusIndex = _tmpItemList.Count > 0 ? 10 * (ElementNumber - 2) + 2 : 0;
 					RePopulate(focusIndex);
-					EnsureVisible(FindProperty(focusIndex+2));
+					if(_tmpItemList.Count > 0)
+						EnsureVisible(FindProperty(focusIndex+2));
 					this.Focus();
 				}
 			}
