@@ -463,7 +463,7 @@ namespace calravia.common.OpenManager
         // 1001 Diagnostic request message for lighting system
         // 1004 Diagnostic request message for thermoregulation
         // 1013 Diagnostic request message for device system
-        private static EXTERNAL_INTERFACE_DEVICES_NRDIMENSIONS _nrOfDimensions       = EXTERNAL_INTERFACE_DEVICES_NRDIMENSIONS.undefined;
+        private EXTERNAL_INTERFACE_DEVICES_NRDIMENSIONS _nrOfDimensions       = EXTERNAL_INTERFACE_DEVICES_NRDIMENSIONS.undefined;
         public enum EXTERNAL_INTERFACE_DEVICES_NRDIMENSIONS
         {
             undefined = -1,
