@@ -148,6 +148,7 @@ namespace calravia.common.PropertyGrids
             // Measure the text with the grid's own font, so the width check below matches what is
             // drawn.
             SizeF size = g.MeasureString(operationText, this.Font);
+            g.Dispose();
             enumRes.Property.HeightMultiplier = 1;
             // Row height grows with text width relative to the control. Example with Width 400:
             // text wider than 360 and narrower than 660 gets a double row, and text wider than 660
