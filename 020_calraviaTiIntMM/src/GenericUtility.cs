@@ -166,7 +166,7 @@ namespace calravia.TiIntMM
             }
             catch (Exception e)
             {
-                MessageBox.Show(RM.GetString("internalError", e.Message, e.StackTrace), RM.GetString("error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(RM != null ? RM.GetString("internalError", e.Message, e.StackTrace) : e.Message + "\n" + e.StackTrace, RM != null ? RM.GetString("error") : Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
         }
         #endregion
