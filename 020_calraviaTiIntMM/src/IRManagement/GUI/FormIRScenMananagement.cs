@@ -29,7 +29,7 @@ namespace calravia.TiIntMM.IRManagement.GUI
         private IRScenario _currentScenario;
         private bool Cancel;
         private Sequence _sequenceToLink;
-        private bool _cancel;
+        private bool _cancel = true;
         private string _value = string.Empty;
 
         #region Designer Controls
