@@ -1,4 +1,5 @@
 using System;
+using System.Security;
 
 namespace calravia.TiIntMM.IRManagement.Model
 {
@@ -90,11 +91,11 @@ namespace calravia.TiIntMM.IRManagement.Model
         /// </summary>
         internal String ToXML()
         {
-            String xml = String.Format("<IRScen id=\"{0}\" name=\"{1}\">", Id, Name) + Environment.NewLine;
-            xml += String.Format("  <open>{0}</open>", _open);
+            String xml = String.Format("<IRScen id=\"{0}\" name=\"{1}\">", Id, SecurityElement.Escape(Name)) + Environment.NewLine;
+            xml += String.Format("  <open>{0}</open>", SecurityElement.Escape(_open));
             xml += String.Format("  <IDSeq>{0}</IDSeq>", _idSeq);
-            xml += String.Format("  <ctx>{0}</ctx>", _ctx);
-            xml += String.Format("  <default_amb>{0}</default_amb>", _diff);
+            xml += String.Format("  <ctx>{0}</ctx>", SecurityElement.Escape(_ctx));
+            xml += String.Format("  <default_amb>{0}</default_amb>", SecurityElement.Escape(_diff));
             xml += "</IRScen>";
             return xml;
         }
