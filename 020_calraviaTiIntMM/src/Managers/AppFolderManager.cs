@@ -35,12 +35,15 @@ namespace calravia.TiIntMM.Managers
         /// <summary>
         /// projectHome and log sit under the user's documents folder. All others sit under common
         /// application data, both in CalraVia\SoftwareNameWithVersion. Dictionary.Add throws on a
-        /// duplicate key, so this must run only once.
+        /// duplicate key, so a call after the first returns at once.
         /// </summary>
         private static void Init()
         {
           lock (plock)
           {
+              if (inited)
+                  return;
+
               MyDocumentsFolder_BT = Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "CalraVia"), ConfiguratorAttributes.SoftwareNameWithVersion);
               AppDataFolder_BT = Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "CalraVia"), ConfiguratorAttributes.SoftwareNameWithVersion);
 
