@@ -91,8 +91,9 @@ namespace calravia.TiIntMM.Managers
         }
 
         /// <summary>
-        /// Expects the abil_mediacenter, abil_ir and ver_sw nodes to exist in the loaded document,
-        /// because each one is written without a null check.
+        /// Expects the ver_sw node to exist in the loaded document, because it is written without
+        /// a null check. A missing abil_mediacenter or abil_ir node stays missing, which Load reads
+        /// as the same working mode.
         /// </summary>
         internal void Save() 
         {
@@ -100,16 +101,16 @@ namespace calravia.TiIntMM.Managers
             switch (_wrkMode)
             {
                 case WorkingMode.mce:
-                    _xmlDoc.SelectSingleNode("/configuratore/setup/servizi/abil_mediacenter").InnerText = "1";
-                    _xmlDoc.SelectSingleNode("/configuratore/setup/servizi/abil_ir").InnerText = "0";
+                    SetServiceFlag("abil_mediacenter", "1");
+                    SetServiceFlag("abil_ir", "0");
                     break;
                 case WorkingMode.withIR:
-                    _xmlDoc.SelectSingleNode("/configuratore/setup/servizi/abil_mediacenter").InnerText = "0";
-                    _xmlDoc.SelectSingleNode("/configuratore/setup/servizi/abil_ir").InnerText = "1";
+                    SetServiceFlag("abil_mediacenter", "0");
+                    SetServiceFlag("abil_ir", "1");
                     break;
                 case WorkingMode.withoutIR:
-                    _xmlDoc.SelectSingleNode("/configuratore/setup/servizi/abil_mediacenter").InnerText = "0";
-                    _xmlDoc.SelectSingleNode("/configuratore/setup/servizi/abil_ir").InnerText = "0";
+                    SetServiceFlag("abil_mediacenter", "0");
+                    SetServiceFlag("abil_ir", "0");
                     break;
             }
 
@@ -125,6 +126,13 @@ namespace calravia.TiIntMM.Managers
             // FileLocation and FileName must both be set before saving.
             _xmlDoc.Save(Path.Combine(_fileLocation, _fileName));
 
+        }
+
+        private void SetServiceFlag(String name, String value)
+        {
+            XmlNode node = _xmlDoc.SelectSingleNode("/configuratore/setup/servizi/" + name);
+            if (node != null)
+                node.InnerText = value;
         }
 
 
