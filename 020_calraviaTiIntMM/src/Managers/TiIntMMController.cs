@@ -1263,9 +1263,8 @@ namespace calravia.TiIntMM.Managers
                     Console.WriteLine("[CheckProjectStatus] valido + modificato");
                     try
                     {
-                        // Errors from Save are reported below and not rethrown. Cancel keeps the
-                        // value it held when the exception occurred, which is false unless Save
-                        // had already set it, so the caller carries on.
+                        // Errors from Save are reported below and not rethrown. Cancel is then
+                        // set to true, so the caller stops and the unsaved changes are kept.
                         _prjManager.Save(onExit,out Cancel, out accepted, saveAs);
                         if (Cancel)
                         {
@@ -1294,6 +1293,7 @@ namespace calravia.TiIntMM.Managers
                             GenericUtility.RM.GetString("error"),
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Error);
+                        Cancel = true;
                     }
                  
                 }
