@@ -91,6 +91,7 @@ namespace calravia.TiIntMM.Managers
         internal void SetWorkingMode(WorkingMode cfgMode)
         {
             _stepArray = new List<WizardStep>();
+            currentIndex = 0;
             
             switch (cfgMode)
             {
