@@ -349,7 +349,7 @@ namespace calravia.Plugins.VCTAddress
                 //Dato X = 3, la posizione di ogni proprietà dei press meristi nel 3° item si troverà alla posizione: 3*10+3. cioè 33.
                 int position = ElementNumber * 10 + 3;
                 RePopulate(position);
-                base.EnsureVisible(base.FindProperty(position + 1));
+                base.EnsureVisible(base.FindProperty(position));
                 this.Focus();
             }
             catch (Exception ex)
@@ -376,10 +376,16 @@ namespace calravia.Plugins.VCTAddress
                 // Nothing happens with no items or with the root (id 0) selected.
                 if ((ElementNumber > 0) && (id > 0))
                 {
-                    // Only ids ending in 3 or 4 are decoded; for any other ending item stays 0 and
+                    // Ids ending in 1, 2 or 3 are decoded; for any other ending item stays 0 and
                     // the first item is removed.
                     switch (_idStringDecode)
                     {
+                        case "1":
+                            item = (id - 1) / 10;
+                            break;
+                        case "2":
+                            item = (id - 2) / 10;
+                            break;
                         case "3":
                             item = (id - 3) / 10;
                             break;
@@ -391,9 +397,9 @@ namespace calravia.Plugins.VCTAddress
                     //Se elimino l'elemento finale la posizione durante il riordino 
                     //può ritrovarsi a puntare su di un valore che non è più presente nella struttura.
                     //Quindi sposto indietro la posizione di 2 posizioni.
-                    int position = 10 * (ElementNumber - 2) + 3;
+                    int position = Math.Max(0, 10 * (ElementNumber - 2) + 3);
                     RePopulate(position);
-                    base.EnsureVisible(base.FindProperty(position + 2));
+                    base.EnsureVisible(base.FindProperty(position));
                     this.Focus();
                 }
             }
