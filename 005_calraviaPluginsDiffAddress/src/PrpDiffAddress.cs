@@ -311,11 +311,17 @@ namespace calravia.Plugins.DiffAddress
                 string propId = index.ToString().Substring(index.ToString().Length - 1, 1);
 
                 int itemIndex = 0;
-                // Any other selected cell leaves itemIndex at 0, so the first entry is removed.
+                // Each row of an entry, its header (id ending in 1) included, removes that entry.
                 if (ElementNumber > 0 && index > 0)
                 {
                     switch (propId)
                     {
+                        case "1":
+                            itemIndex = (index - 1) / 10;
+                            break;
+                        case "2":
+                            itemIndex = (index - 2) / 10;
+                            break;
                         case "3":
                             itemIndex = (index - 3) / 10;
                             break;
