@@ -4,6 +4,7 @@ using System.Linq;
 using System.Windows.Forms;
 using VisualHint.SmartPropertyGrid;
 using Xunit;
+using calravia.Plugins.DiffAddress;
 using calravia.Plugins.IPAddress;
 using calravia.Plugins.VCTAddress;
 
@@ -48,6 +49,23 @@ namespace calravia.Plugins.Tests
             });
 
             Assert.Equal(new object[] { "192.168.1.10" }, plugin.GetValues().ToArray());
+        }
+
+        [Fact]
+        public void RemoveTakesOutTheEntryOfTheSelectedRow()
+        {
+            DiffAddressUtility plugin = new DiffAddressUtility("it", false, 0);
+            plugin.SetValues(new ArrayList { "37", "52" });
+
+            ShowAndDrive(plugin, (form, grid) =>
+            {
+                // the header row of the second entry
+                grid.SelectProperty(grid.FindProperty(11));
+                PluginsUtility.GetItemManager.uiButtonRemove.PerformClick();
+                form.uiButtonConfirm.PerformClick();
+            });
+
+            Assert.Equal(new object[] { "37" }, plugin.GetValues().ToArray());
         }
 
         /// <summary>

@@ -188,6 +188,11 @@ namespace calravia.Plugins.Tests
             Assert.Equal("Radio", entity.ListOfSourcesArray.Single().Descr);
             string xml = plugin.GetXmlData();
             Assert.Equal(new[] { "<type>1</type>", IR, Audio }, xml.Split(new[] { '\r', '\n' }, System.StringSplitOptions.RemoveEmptyEntries));
+
+            // Descriptions holding markup characters are written back escaped, as they were read.
+            string escaped = "<type>1</type>" + IR.Replace(">TV<", ">TV &amp; DVD<") + Audio.Replace(">Radio<", ">R&amp;B<");
+            plugin.SetXmlData(escaped, true, 1);
+            Assert.Equal(escaped, plugin.GetXmlData().Replace("\r", "").Replace("\n", ""));
         }
 
         [Fact]

@@ -80,6 +80,7 @@ namespace calravia.Plugins.Tests
     {
         private const string Xml = "<item> <id>17</id> <cid>6002</cid> <descr>Radio</descr> <where>1</where></item>"
                                  + "<item> <id>16</id> <cid>6001</cid> <descr>Tuner</descr> <where>2</where></item>";
+        private const string Escaped = "<item> <id>16</id> <cid>6001</cid> <descr>R&amp;B &lt;CD&gt;</descr> <where>3</where></item>";
 
         [Fact]
         public void XmlReadIsWrittenBackAndBadSourcesAreFlaggedByField()
@@ -89,6 +90,9 @@ namespace calravia.Plugins.Tests
 
             Assert.Equal(Xml, plugin.GetXmlData());
             Assert.Equal("2 sorgenti", plugin.GetDescription());
+            // A description holding markup characters is read and written back escaped.
+            plugin.SetXmlData(Escaped);
+            Assert.Equal(Escaped, plugin.GetXmlData());
 
             ListOfSourcesValidationResult bad = (ListOfSourcesValidationResult)plugin.IsValid(new ArrayList {
                 new ListOfSourcesEntity("9", "A description of 21 c", ListOfSourcesType.Aux) })[0];

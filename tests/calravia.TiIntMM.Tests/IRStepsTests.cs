@@ -184,6 +184,7 @@ namespace calravia.TiIntMM.Tests
                 data.Sequences.Add(seq);
                 data.Scenarios.Add(new IRScenario(1, "Film", "*0*5*#2##", 4, "multimedia", "3"));
                 data.Scenarios.Add(new IRScenario(2, "Night", "*15*07*37##", 4, "none", "0"));
+                data.Scenarios.Add(new IRScenario(3, "Luci & TV", "*0*6*#2##", 4, "none", "0"));
                 data.Save();
             });
             // From IR Gest (the first step) to IR Scenarios.
@@ -207,11 +208,24 @@ namespace calravia.TiIntMM.Tests
                     return true;
                 });
             }
+            // A new scenario's dialog closed with X adds nothing.
+            Ui.Do(() =>
+            {
+                Field<ComboBox>(scenarios, "_sequence").SelectedIndex = 0;
+                Invoke(scenarios, "New_Click");
+            }, f =>
+            {
+                if (!(f is FormIRScenMananagement)) return false;
+                f.Close();
+                return true;
+            });
+            Assert.Equal(3, Ui.Get(() => Field<ListBox>(scenarios, "_scenarios").Items.Count));
             Click("uiButtonSave");
             IRScenarios read = Ui.Get(() => IRProjectData.Load(null).Scenarios);
             Assert.Equal(new[] { "*0*5*#2##", "*15*07*37##" }, new[] { read[0].Open, read[1].Open });
             Assert.Equal(new[] { "Film", "multimedia", "3" }, new[] { read[0].Name, read[0].Ctx, read[0].Diff });
             Assert.Equal(4, read[1].IDSeq);
+            Assert.Equal("Luci & TV", read[2].Name);
 
             // An address the AutomationAddress plug-in does not accept makes the step invalid.
             List<string> errors = null;
