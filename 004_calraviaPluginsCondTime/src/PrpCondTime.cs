@@ -120,7 +120,6 @@ namespace calravia.Plugins.CondTime
                 {
                     // The new list is replaced at once; the grid keeps a reference to the caller's
                     // list, not a copy, and edits go straight into it.
-                    _tmpItemList = new ArrayList();
                     _tmpItemList = tmpPluginsItemList;
                 }
 

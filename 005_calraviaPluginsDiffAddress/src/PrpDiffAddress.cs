@@ -102,7 +102,6 @@ namespace calravia.Plugins.DiffAddress
                 // A null list keeps the current working list, which RePopulate depends on.
                 if (tmpPluginsItemList != null)
                 {
-                    _tmpItemList = new ArrayList();
                     _tmpItemList = tmpPluginsItemList;
                 }
 

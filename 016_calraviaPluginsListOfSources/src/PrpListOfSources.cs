@@ -85,7 +85,6 @@ namespace calravia.Plugins.ListOfSources
 				{
 					// The list passed in is kept by reference; edits in the grid change the
 					// caller's items directly.
-					_tmpItemList = new ArrayList();
 					_tmpItemList = tmpPluginsItemList;
 				}
 				// With a null list on the first call _tmpItemList is still null and this throws,

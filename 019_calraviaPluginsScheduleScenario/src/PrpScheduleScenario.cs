@@ -95,7 +95,6 @@ namespace calravia.Plugins.ScheduleScenario
                 }
                 if (tmpPluginsItemList != null)
                 {
-                    _tmpItemList = new ArrayList();
                     _tmpItemList = tmpPluginsItemList;
                 }
                 // Only the first item is edited; if no list has been set yet, this throws and is

@@ -131,7 +131,6 @@ namespace calravia.Plugins.VCTAddress
                 // copied, so edits in the grid change the caller's items.
                 if (tmpPluginsItemList != null)
                 {
-                    _tmpItemList = new ArrayList();
                     _tmpItemList = tmpPluginsItemList;
                 }
                 this.BeginUpdate();

@@ -192,7 +192,6 @@ namespace calravia.Plugins.ListOfMultimediaSources {
 					// When the list is null the previous _tmpItem is kept, which is how RePopulate
 					// rebuilds from the current edits; the first call must pass a list whose
 					// element 0 is a ListOfMultimediaSourcesItem.
-					this._tmpItemList = new ArrayList();
 					this._tmpItemList = tmpPluginsItemList;
 					this._tmpItem = (ListOfMultimediaSourcesItem) tmpPluginsItemList[0];
 				}
