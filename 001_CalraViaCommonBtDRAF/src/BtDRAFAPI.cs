@@ -305,8 +305,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPFinderCb_DeviceAdded(object sender, IUPnPDevice e)
         {
-            object o = glSyncRoot;
-            Monitor.Enter(o);
+            Monitor.Enter(glSyncRoot);
             try
             {
 
@@ -332,7 +331,7 @@ namespace CalraVia.Common.BtDRAF
             }
             finally
             {
-                Monitor.Exit(o);
+                Monitor.Exit(glSyncRoot);
             }
         }
         /// <summary>
@@ -340,8 +339,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPFinderCb_DeviceRemoved(object sender, DeviceFinderArgs e)
         {
-            object o = glSyncRoot;
-            Monitor.Enter(o);
+            Monitor.Enter(glSyncRoot);
             try
             {
                 string UDN;
@@ -370,7 +368,7 @@ namespace CalraVia.Common.BtDRAF
             }
             finally
             {
-                Monitor.Exit(o);
+                Monitor.Exit(glSyncRoot);
             }
         }
         /// <summary>
@@ -378,8 +376,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPServiceInstanceDiedForward(string udn, string serviceID)
         {
-            object o = glSyncRoot;
-            Monitor.Enter(o);
+            Monitor.Enter(glSyncRoot);
 
             try
             {
@@ -407,7 +404,7 @@ namespace CalraVia.Common.BtDRAF
             }
             finally
             {
-                Monitor.Exit(o);
+                Monitor.Exit(glSyncRoot);
             }
         }
         /// <summary>
@@ -415,8 +412,7 @@ namespace CalraVia.Common.BtDRAF
         /// </summary>
         private void UPNPStateVariableChangedForward(string udn, string serviceID, string varName, string varValue)
         {
-            object o = glSyncRoot;
-            Monitor.Enter(o);
+            Monitor.Enter(glSyncRoot);
 
             try
             {
@@ -456,7 +452,7 @@ namespace CalraVia.Common.BtDRAF
             }
             finally
             {
-                Monitor.Exit(o);
+                Monitor.Exit(glSyncRoot);
             }
         }
 
