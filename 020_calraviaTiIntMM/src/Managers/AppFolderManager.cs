@@ -176,7 +176,7 @@ namespace calravia.TiIntMM.Managers
             catch (Exception)
             {
                 // Any copy failure surfaces as code 9012, and the inner exception is not kept.
-                throw new BTException(9012);
+                throw new BTException((int)ErrorCodes.internalError_unableToCopyFolder);
 
             }
 

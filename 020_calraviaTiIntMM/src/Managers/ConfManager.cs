@@ -86,7 +86,7 @@ namespace calravia.TiIntMM.Managers
             }
             catch (Exception)
             {
-                throw new BTException(1000);
+                throw new BTException((int)ErrorCodes.configurationFileNotValid);
             }
         }
 

@@ -54,7 +54,7 @@ namespace calravia.TiIntMM.Managers
             }
             catch (Exception)
             {
-                throw new BTException(11);
+                throw new BTException((int)ErrorCodes.unableToInitIRGestComponent);
             }
             finally
             {

@@ -84,7 +84,7 @@ namespace calravia.common.utils
 
             catch (Exception)
             {
-                throw new Exceptions.BTException(10008);
+                throw new Exceptions.BTException((int)ErrorCodes.unableToCopyFolder);
             }
         }
 
@@ -268,7 +268,7 @@ namespace calravia.common.utils
             }
             catch (Exception)
             {
-                throw new Exceptions.BTException(10007, string.Empty);
+                throw new Exceptions.BTException((int)ErrorCodes.cantCreateDir, string.Empty);
             }
         }
 
@@ -322,7 +322,7 @@ namespace calravia.common.utils
             }
             catch (Exception)
             {
-                throw new Exceptions.BTException(10001, string.Empty);
+                throw new Exceptions.BTException((int)ErrorCodes.cantDeleteDir, string.Empty);
             }
         }
 
@@ -413,7 +413,7 @@ namespace calravia.common.utils
             catch (Exception e)
             {
                 // Failures are reported as 10003, with the original stack trace as the message.
-                throw new calravia.common.Exceptions.BTException(10003, e.StackTrace);
+                throw new calravia.common.Exceptions.BTException((int)ErrorCodes.unableToZipFile, e.StackTrace);
             }
         }
 
@@ -521,7 +521,7 @@ namespace calravia.common.utils
             }
             catch (Exception)
             {
-                throw new Exceptions.BTException(10003, string.Empty);
+                throw new Exceptions.BTException((int)ErrorCodes.unableToZipFile, string.Empty);
             }
         }
 
@@ -580,7 +580,7 @@ namespace calravia.common.utils
 
                 if (!File.Exists(zipFileFullPath))
                 {
-                    throw new Exceptions.BTException(10007, string.Empty);
+                    throw new Exceptions.BTException((int)ErrorCodes.fileNotFound, string.Empty);
                 }
                 using (ZipInputStream s = new ZipInputStream(File.OpenRead(zipFileFullPath)))
                 {
@@ -635,7 +635,7 @@ namespace calravia.common.utils
                                 // before anything is created.
                                 if (!IsPathInsideFolder(dirname, destinationFolder))
                                 {
-                                    throw new calravia.common.Exceptions.BTException(10002, string.Empty);
+                                    throw new calravia.common.Exceptions.BTException((int)ErrorCodes.unableToExtractFile, string.Empty);
                                 }
                                 Directory.CreateDirectory(dirname);
                             }
@@ -655,7 +655,7 @@ namespace calravia.common.utils
                             // below, and the entry's directory part is dropped.
                             if (useFolderName && !IsPathInsideFolder(outputfileName, destinationFolder))
                             {
-                                throw new calravia.common.Exceptions.BTException(10002, string.Empty);
+                                throw new calravia.common.Exceptions.BTException((int)ErrorCodes.unableToExtractFile, string.Empty);
                             }
 
                             // The entry's directory is created before the name filter below.
@@ -702,7 +702,7 @@ namespace calravia.common.utils
                             }
                             catch (Exception)
                             {
-                                throw new calravia.common.Exceptions.BTException(10006, string.Empty);
+                                throw new calravia.common.Exceptions.BTException((int)ErrorCodes.unableToCreateFile, string.Empty);
                             }
 
                             using (streamWriter)
@@ -722,7 +722,7 @@ namespace calravia.common.utils
                                         }
                                         catch (Exception)
                                         {
-                                            throw new calravia.common.Exceptions.BTException(10005, string.Empty);
+                                            throw new calravia.common.Exceptions.BTException((int)ErrorCodes.unableToWriteToStream, string.Empty);
                                         }
                                     }
                                     else
@@ -745,7 +745,7 @@ namespace calravia.common.utils
                     throw;
                 }
                 else
-                    throw new calravia.common.Exceptions.BTException(10002, string.Empty);
+                    throw new calravia.common.Exceptions.BTException((int)ErrorCodes.unableToExtractFile, string.Empty);
 
             }
         }
