@@ -292,7 +292,7 @@ namespace calravia.Plugins.ListOfSources
 		{
 			try
 			{
-				int id = ((PropertyEnumerator)SelectedPropertyEnumerator).Property.Id;
+				int id = SelectedPropertyEnumerator.Property.Id;
 				string mode = id.ToString().Substring(id.ToString().Length-1, 1);
 
 				if(ElementNumber > 0 && id > 0)

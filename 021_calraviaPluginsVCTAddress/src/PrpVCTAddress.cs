@@ -187,7 +187,7 @@ namespace calravia.Plugins.VCTAddress
 
                 // FindProperty must find focusIndex; an id that does not exist makes this call
                 // throw, which is wrapped as a BTException below.
-                base.SelectProperty(base.FindProperty(focusIndex).GetVisibleDeepEnumerator() as PropertyEnumerator);
+                base.SelectProperty(base.FindProperty(focusIndex).GetVisibleDeepEnumerator());
             }
             catch (Exception ex)
             {
@@ -368,7 +368,7 @@ namespace calravia.Plugins.VCTAddress
             try
             {
                 //variabile di IO della funzionalità.
-                int id = ((PropertyEnumerator)base.SelectedPropertyEnumerator).Property.Id;
+                int id = base.SelectedPropertyEnumerator.Property.Id;
                 string _idString = id.ToString();
                 string _idStringDecode = _idString.Substring(_idString.Length - 1, 1);
                 int item = 0;

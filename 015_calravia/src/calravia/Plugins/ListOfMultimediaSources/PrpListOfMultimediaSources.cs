@@ -607,7 +607,7 @@ namespace calravia.Plugins.ListOfMultimediaSources {
 
             try {
 
-                int enumeratorId		= ((PropertyEnumerator)this.SelectedPropertyEnumerator).Property.Id;
+                int enumeratorId		= this.SelectedPropertyEnumerator.Property.Id;
 			    string strPropertyInd	= enumeratorId.ToString().Substring(enumeratorId.ToString().Length - 1, 1);
 
                 if (ElementNumber > 0 && enumeratorId > 10) {
