@@ -309,25 +309,10 @@ namespace calravia.Plugins.DiffAddress
                 int index = this.SelectedPropertyEnumerator.Property.Id;
                 string propId = index.ToString().Substring(index.ToString().Length - 1, 1);
 
-                int itemIndex = 0;
                 // Each row of an entry, its header (id ending in 1) included, removes that entry.
                 if (ElementNumber > 0 && index > 0)
                 {
-                    switch (propId)
-                    {
-                        case "1":
-                            itemIndex = (index - 1) / 10;
-                            break;
-                        case "2":
-                            itemIndex = (index - 2) / 10;
-                            break;
-                        case "3":
-                            itemIndex = (index - 3) / 10;
-                            break;
-                        case "4":
-                            itemIndex = (index - 4) / 10;
-                            break;
-                    }
+                    int itemIndex = (index - int.Parse(propId)) / 10;
 
                     _tmpItemList.RemoveAt(itemIndex);
 

@@ -371,27 +371,11 @@ namespace calravia.Plugins.VCTAddress
                 int id = base.SelectedPropertyEnumerator.Property.Id;
                 string _idString = id.ToString();
                 string _idStringDecode = _idString.Substring(_idString.Length - 1, 1);
-                int item = 0;
                 // Nothing happens with no items or with the root (id 0) selected.
                 if ((ElementNumber > 0) && (id > 0))
                 {
-                    // Ids ending in 1, 2 or 3 are decoded; for any other ending item stays 0 and
-                    // the first item is removed.
-                    switch (_idStringDecode)
-                    {
-                        case "1":
-                            item = (id - 1) / 10;
-                            break;
-                        case "2":
-                            item = (id - 2) / 10;
-                            break;
-                        case "3":
-                            item = (id - 3) / 10;
-                            break;
-                        case "4":
-                            item = (id - 4) / 10;
-                            break;
-                    }
+                    // Each row of an item (ids ending in 1, 2 or 3) removes that item.
+                    int item = (id - int.Parse(_idStringDecode)) / 10;
                     _tmpItemList.RemoveAt(item);
                     //Se elimino l'elemento finale la posizione durante il riordino 
                     //può ritrovarsi a puntare su di un valore che non è più presente nella struttura.
