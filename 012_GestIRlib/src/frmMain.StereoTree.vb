@@ -252,11 +252,11 @@ Partial Public Class frmMain
 	Private Sub MakeLabelNodeStereo(ByVal N As TreeNode)
 		' Sets the text and font of one tree node from the current counts, so
 		' GetSteroCommandNumber has to run first for the labels to be current.
-		Dim f As System.Drawing.Font
-		Dim fb As System.Drawing.Font
+		Static f As System.Drawing.Font
+		Static fb As System.Drawing.Font
 
-		fb = New System.Drawing.Font(TWStereo.Font, FontStyle.Bold)
-		f = New System.Drawing.Font(TWStereo.Font, FontStyle.Regular)
+		If fb Is Nothing Then fb = New System.Drawing.Font(TWStereo.Font, FontStyle.Bold)
+		If f Is Nothing Then f = New System.Drawing.Font(TWStereo.Font, FontStyle.Regular)
 
 		' The match ignores the case of the node name; a name outside these cases leaves the node
 		' unchanged.
@@ -353,7 +353,7 @@ Partial Public Class frmMain
 				Else
                     ' The cycle count comes first in the brackets. With 3 commands and 1 cycle
                     ' command the label reads "description (1,3)".
-                    N.Text = String.Format(glStereoCommand.Sorgente1.Descrizione & " ({1},{0})", glStereoCommand.Sorgente1.CommandEvent.NumCommand, glStereoCommand.Sorgente1.CycleEvent.NumCommand)
+                    N.Text = String.Format("{0} ({2},{1})", glStereoCommand.Sorgente1.Descrizione, glStereoCommand.Sorgente1.CommandEvent.NumCommand, glStereoCommand.Sorgente1.CycleEvent.NumCommand)
                     N.NodeFont = fb
 				End If
 			Case "NSOURCE2"
@@ -361,7 +361,7 @@ Partial Public Class frmMain
 					N.Text = My.Resources.SOURCE2
                     N.NodeFont = f
 				Else
-                    N.Text = String.Format(glStereoCommand.Sorgente2.Descrizione & " ({1},{0})", glStereoCommand.Sorgente2.CommandEvent.NumCommand, glStereoCommand.Sorgente2.CycleEvent.NumCommand)
+                    N.Text = String.Format("{0} ({2},{1})", glStereoCommand.Sorgente2.Descrizione, glStereoCommand.Sorgente2.CommandEvent.NumCommand, glStereoCommand.Sorgente2.CycleEvent.NumCommand)
                     N.NodeFont = fb
 				End If
 			Case "NSOURCE3"
@@ -369,7 +369,7 @@ Partial Public Class frmMain
 					N.Text = My.Resources.SOURCE3
                     N.NodeFont = f
 				Else
-                    N.Text = String.Format(glStereoCommand.Sorgente3.Descrizione & " ({1},{0})", glStereoCommand.Sorgente3.CommandEvent.NumCommand, glStereoCommand.Sorgente3.CycleEvent.NumCommand)
+                    N.Text = String.Format("{0} ({2},{1})", glStereoCommand.Sorgente3.Descrizione, glStereoCommand.Sorgente3.CommandEvent.NumCommand, glStereoCommand.Sorgente3.CycleEvent.NumCommand)
                     N.NodeFont = fb
 				End If
 			Case "NSOURCE4"
@@ -377,7 +377,7 @@ Partial Public Class frmMain
 					N.Text = My.Resources.SOURCE4
                     N.NodeFont = f
 				Else
-                    N.Text = String.Format(glStereoCommand.Sorgente4.Descrizione & " ({1},{0})", glStereoCommand.Sorgente4.CommandEvent.NumCommand, glStereoCommand.Sorgente4.CycleEvent.NumCommand)
+                    N.Text = String.Format("{0} ({2},{1})", glStereoCommand.Sorgente4.Descrizione, glStereoCommand.Sorgente4.CommandEvent.NumCommand, glStereoCommand.Sorgente4.CycleEvent.NumCommand)
                     N.NodeFont = fb
 				End If
 		End Select
