@@ -177,6 +177,7 @@ Partial Public Class frmMain
 
         ' UCase makes the match case-insensitive. A source node on its own is rejected, so the
         ' user has to pick one of its children.
+        If TWStereo.SelectedNode Is Nothing Then Exit Sub
         Select Case UCase(TWStereo.SelectedNode.Name)
             Case "NSOURCE1", "NSOURCE2", "NSOURCE3", "NSOURCE4"
                 MsgBox(My.Resources.SELECTTYPE, MsgBoxStyle.Information, My.Resources.WARNING)
