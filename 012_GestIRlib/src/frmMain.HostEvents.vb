@@ -74,9 +74,9 @@ Partial Public Class frmMain
 
             Parametri = Parametri & " /COM=" & glCommPort & " "
 
-            ' Only neutral culture names match here, so "it" gives ITA but "it-IT" becomes "IT-IT"
-            ' and falls through to ENG.
-            Select Case UCase(My.Application.UICulture.ToString)
+            ' A specific culture is matched through its neutral parent, so "it" and "it-IT" both
+            ' give ITA.
+            Select Case UCase(If(My.Application.UICulture.IsNeutralCulture, My.Application.UICulture, My.Application.UICulture.Parent).ToString)
                 Case "IT"
                     MyCulture = "ITA"
                 Case "FR"
@@ -166,15 +166,20 @@ Partial Public Class frmMain
                 MsgBox(My.Resources.FIRSTCMD, MsgBoxStyle.Information, My.Resources.WARNING)
             End If
 
+            If grdCommand.CurrentRow Is Nothing Then Exit Sub
             ' When the cell is empty, ID_Command keeps its default, the all-zero Guid.
             If Not grdCommand.CurrentRow.Cells("ID_COMMAND").Value Is Nothing Then
                 mythis_ID_Command_INT = grdCommand.CurrentRow.Cells("ID_COMMAND").Value
                 ID_Command = CType(grdCommand.CurrentRow.Cells("ID_COMMAND").Value, Guid)
             End If
+            Err.Clear()
             ' Deleting first leaves the inserted command as the only row in the table.
             SelecteD_COMMANDTableAdapter.DeleteALL()
+            If Err.Number <> 0 Then Exit Sub
             SelecteD_COMMANDTableAdapter.InsertSELECT_COMMAND(ID_Command)
+            If Err.Number <> 0 Then Exit Sub
             SelecteD_COMMANDTableAdapter.UpdateALLData()
+            If Err.Number <> 0 Then Exit Sub
 
 
             GRDCommandSelected = New TiTotalIRDataSet.SELECTED_COMMANDDataTable()
