@@ -171,9 +171,9 @@ Partial Public Class frmMain
 
     Private Sub main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim errMsg As String = ""
-        ' Any runtime error below is skipped and execution continues with the next statement, so
-        ' the splash close at the end is still reached.
-        On Error Resume Next
+        ' Any runtime error below is reported by the handler at the end, which also closes the
+        ' splash.
+        On Error GoTo ErrLoad
 
         ' The show condition must match the close condition further down, or the splash is left
         ' open or closed without having been shown.
@@ -233,7 +233,14 @@ Partial Public Class frmMain
         If mvar_OperatingMode <> enModeType.REMOTECONTROL Then
             Splash.Close()
         End If
+        Exit Sub
 
+ErrLoad:
+        MsgBox(Err.Description, MsgBoxStyle.Critical, My.Resources.WARNING)
+        If mvar_OperatingMode <> enModeType.REMOTECONTROL Then
+            Splash.Close()
+        End If
+        RaiseEvent AppEnd(True)
 
     End Sub
 
