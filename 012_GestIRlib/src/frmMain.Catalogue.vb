@@ -127,6 +127,7 @@ Partial Public Class frmMain
                     ' Err.Raise turns a failed check into an exception, so every failure ends in
                     ' the single Catch message that shows the reason.
                     If Validate_SignDB(OpenFileDialog1.FileName, False, mymsgerr) = False Then Err.Raise(10001, , mymsgerr)
+                    Dim strFileActive As String = glFileWork
                     glFileWork = OpenFileDialog1.FileName
                     Dim strConnNew As String
                     ' Every adapter connection is closed before the connection string changes,
@@ -139,7 +140,15 @@ Partial Public Class frmMain
                     strConnNew = "Data Source=" & glFileWork & ";Version=3"
 
                     glCNN.ConnectionString = strConnNew
-                    glCNN.Open() : AnA_TYPE_DEVICETableAdapter.Connection = glCNN
+                    Try
+                        glCNN.Open()
+                    Catch
+                        glCNN.ConnectionString = strConnActive
+                        glFileWork = strFileActive
+                        glCNN.Open()
+                        Throw
+                    End Try
+                    AnA_TYPE_DEVICETableAdapter.Connection = glCNN
                     AnA_BRANDTableAdapter.Connection = glCNN : AnA_REMOTE_COMMANDTableAdapter.Connection = glCNN
                     AnA_COMMANDTableAdapter.Connection = glCNN : SelecteD_COMMANDTableAdapter.Connection = glCNN
                     ' The status bar shows the new file even if loading its tables fails
@@ -372,7 +381,7 @@ GOON:
         SelectCMD4SteroControl()
     End Sub
     ''' <summary>
-    ''' Errors are skipped line by line. With fewer than two ports, Items(1) fails and no port is
+    ''' Errors are skipped line by line. With no ports, Items(0) fails and no port is
     ''' left selected.
     ''' </summary>
     Private Sub RefreshCom_Click(ByVal sender As System.Object, ByVal e As Janus.Windows.UI.CommandBars.CommandEventArgs) Handles RefreshCom.Click
@@ -394,8 +403,8 @@ GOON:
             If comNB = ModGen.glCommPort Then comportobj.SelectedItem = comportobj.Items(comportobj.Items.Count - 1)
         Next
         If comportobj.SelectedItem Is Nothing Then
-            ' When the saved port is not listed, the second item in the list is chosen.
-            comportobj.SelectedItem = comportobj.Items(1)
+            ' When the saved port is not listed, the first item in the list is chosen.
+            comportobj.SelectedItem = comportobj.Items(0)
 
         End If
 
@@ -559,7 +568,7 @@ GOON:
                 glDbSaved = False
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, My.Resources.WARNING)
         End Try
     End Sub
 
