@@ -39,7 +39,7 @@ Partial Public Class frmMain
                 End If
             Next
             glCNN = New Mono.Data.Sqlite.SqliteConnection
-            If .SelectedItem Is Nothing Then .SelectedValue = .Items(1).Index
+            If .SelectedItem Is Nothing Then .SelectedItem = .Items(0)
         End With
 
         ' A missing TIMEOUTPROTOCOLL key falls back to 25. SaveRegKey then writes the value back,
