@@ -174,7 +174,7 @@ Partial Public Class frmMain
                     ' SELECTED_COMMAND is refilled after UpdateALLData so its grid shows the rows
                     ' as that update left them.
                     SelecteD_COMMANDTableAdapter.Fill(TiTotalIRDataSet.SELECTED_COMMAND)
-
+                    Return True
                 End If
 
             Catch ex As Exception
@@ -277,7 +277,7 @@ Partial Public Class frmMain
         Dim rd As Janus.Windows.GridEX.GridEXRow
         Dim n99, ncmd As Integer
         n99 = grdEventStereo.Row
-        ' n99 holds the 1-based loop position of the first invalid slot, or -1 while none is
+        ' n99 holds the order number (Ordine) of the first invalid slot read, or -1 while none is
         ' found.
         n99 = -1
         UpdateTreeStereo()
@@ -387,7 +387,7 @@ Partial Public Class frmMain
                     rd.Cells("ordine").Value = rCommandStereo.Ordine
                     rd.Cells("valido").Value = rCommandStereo.Valid
                     If n99 = -1 And Not rCommandStereo.Valid Then
-                        n99 = i
+                        n99 = rCommandStereo.Ordine
                     End If
                     rd.Cells("import").Value = rCommandStereo.ToImport
 
@@ -467,7 +467,7 @@ Partial Public Class frmMain
                     rd.Cells("ordine").Value = rCommandStereo.Ordine
                     rd.Cells("valido").Value = rCommandStereo.Valid
                     If n99 = -1 And Not rCommandStereo.Valid Then
-                        n99 = i
+                        n99 = rCommandStereo.Ordine
                     End If
                     rd.Cells("import").Value = rCommandStereo.ToImport
 
@@ -546,7 +546,7 @@ Partial Public Class frmMain
                     rd.Cells("ordine").Value = rCommandStereo.Ordine
                     rd.Cells("valido").Value = rCommandStereo.Valid
                     If n99 = -1 And Not rCommandStereo.Valid Then
-                        n99 = i
+                        n99 = rCommandStereo.Ordine
                     End If
                     rd.Cells("import").Value = rCommandStereo.ToImport
 
@@ -561,7 +561,7 @@ Partial Public Class frmMain
                 grdStereoDescri.ClearItems()
 
         End Select
-        ' Example: if the first invalid slot is the second one read, n99 = 2 and row 1 is
+        ' Example: if the first invalid slot read has Ordine 2, n99 = 2 and row 1 is
         ' selected. With none invalid, row 0 is selected. Source description nodes leave n99 at
         ' -1, so the event grid also goes to row 0.
         If n99 >= 0 Then
