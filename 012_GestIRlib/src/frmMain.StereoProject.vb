@@ -341,10 +341,10 @@ Partial Public Class frmMain
             End If
 
         End If
-        ' These steps run whether or not a file was chosen or read. A cancelled open still marks
-        ' the project as saved and resets the view to the ON event.
+        ' These steps run whether or not a file was chosen or read. The project is marked as saved
+        ' only after a successful read; the view is always reset to the ON event.
         GetSteroCommandNumber()
-        glStereoCommand.Saved = True
+        If tmpRet = (-1) Then glStereoCommand.Saved = True
         TWStereo.SelectedNode = TWStereo.Nodes("NON")
         LoadGRDStereoConfig(TWStereo.SelectedNode.Name)
 
