@@ -123,6 +123,7 @@ Public Class frmNew
             Me.Close()
 
         Catch ex As Exception
+            MsgBox(ex.Message, vbCritical, My.Resources.WARNING)
 
         End Try
 
