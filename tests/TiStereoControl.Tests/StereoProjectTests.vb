@@ -88,7 +88,8 @@ Public Class StereoProjectTests
 
     ''' <summary>
     ''' Save (MakeXMLPrjStereo) then open (ReadXMLPrjStereo) of a stereo project gives back the
-    ''' same sources, commands and events, the Base64 parameter and raw data included.
+    ''' same sources, commands and events, the Base64 parameter and raw data included; a source
+    ''' description edited in its grid names the source in the tree.
     ''' </summary>
     <Fact>
     Public Sub SavedProject_OpensWithSameSourcesCommandsAndEvents()
@@ -104,6 +105,16 @@ Public Class StereoProjectTests
             ModGen.glStereoCommand = New cStereoCommand
             Assert.True(CBool(User.Invoke(main, "ReadXMLPrjStereo", file)))
             Assert.Equal(saved, Snapshot(main))
+
+            ' A description edited in the source's grid names the source in the tree, braces and all.
+            Dim tree As TreeView = main.Controls.Find("TWStereo", True)(0)
+            Dim descri As Janus.Windows.GridEX.GridEX = main.Controls.Find("grdStereoDescri", True)(0)
+            User.Invoke(main, "GetSteroCommandNumber")
+            tree.SelectedNode = tree.Nodes("NSOURCE2")
+            User.Invoke(main, "LoadGRDStereoConfig", "NSOURCE2")
+            descri.CurrentRow.Cells("descri").Value = "DVD {HD}"
+            User.Invoke(main, "grdStereoDescri_CellUpdated", descri, Nothing)
+            Assert.Equal("DVD {HD} (1,1)", tree.Nodes("NSOURCE2").Text)
         Finally
             IO.File.Delete(file)
             host.Dispose()
@@ -112,7 +123,8 @@ Public Class StereoProjectTests
 
     ''' <summary>
     ''' A damaged project file (cut short, without its key, with parameter data that is not
-    ''' Base64) is refused with the open error and the read reports failure.
+    ''' Base64) is refused with the open error and the read reports failure; opened from the menu,
+    ''' it leaves the edited project unsaved.
     ''' </summary>
     <Fact>
     Public Sub DamagedProjectFile_IsRefusedWithItsError()
@@ -134,6 +146,14 @@ Public Class StereoProjectTests
                     Assert.StartsWith(Text(main, "ERROROPENPRJSTREO"), user.Messages(0))
                 End Using
             Next
+
+            ' Opened from the menu, not saved first (No): the edits stay unsaved when the read fails.
+            ModGen.glStereoCommand.Saved = False
+            Using user As New User(DialogResult.No, User.PickFile(file))
+                User.Invoke(main, "apriStereoPrj_Click", Nothing, Nothing)
+                Assert.Equal(2, user.Messages.Count)
+            End Using
+            Assert.False(ModGen.glStereoCommand.Saved)
         Finally
             IO.File.Delete(file)
             host.Dispose()
