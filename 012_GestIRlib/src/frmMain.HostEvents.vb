@@ -186,7 +186,7 @@ Partial Public Class frmMain
             ' Only the first reloaded row is passed on.
             SelecteD_COMMANDTableAdapter.Fill(GRDCommandSelected)
             If GRDCommandSelected.Rows.Count > 0 Then
-                NewrowView = CType(GRDCommandSelected.Rows(0), DataRow)
+                NewrowView = GRDCommandSelected.Rows(0)
                 myResponse = UpdateStereoCommand(NewrowView)
                 If myResponse = True Then
                     ' The grid is reloaded only when UpdateStereoCommand reports success.

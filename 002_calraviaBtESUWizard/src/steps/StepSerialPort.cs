@@ -168,7 +168,7 @@ namespace calravia.BtESUWizard.steps
                         // Value holds the raw port name stored by PopulateList, not the "COM "
                         // display text. A null SelectedItem throws here and Validate returns
                         // false.
-                        WizardParameter.SerialPortName = ((string)uiComboBoxPort.SelectedItem.Value).ToString();
+                        WizardParameter.SerialPortName = (string)uiComboBoxPort.SelectedItem.Value;
                         // In manual mode the search range is the single chosen port.
                         WizardParameter.StartPort = WizardParameter.SerialPortName;
                         WizardParameter.EndPort = WizardParameter.SerialPortName;
