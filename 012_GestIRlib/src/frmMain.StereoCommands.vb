@@ -128,10 +128,7 @@ Partial Public Class frmMain
                 Next
                 nn = AnA_COMMANDTableAdapter.GetNumFreqDutyDifferent
                 If nn > 0 Then
-                    ' AbortRetryIgnore (2) Or OkCancel (1) gives 3, the same value as YesNoCancel.
-                    ' Combined with Question, the box offers Yes, No and Cancel, so the vbYes and
-                    ' vbNo tests below match its buttons.
-                    nn = MsgBox(My.Resources.QUESTIONIMPORTUPDDB, MsgBoxStyle.Question Or MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel, My.Resources.WARNING)
+                    nn = MsgBox(My.Resources.QUESTIONIMPORTUPDDB, MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, My.Resources.WARNING)
                     ' By this point the selected table has already been emptied and reloaded with
                     ' the imports, and every analytic command has been deselected. Choosing Cancel
                     ' keeps those changes and skips the reload below.
