@@ -36,6 +36,11 @@ namespace calravia.BtESUWizard.Tests
         public string CloseText = "Close";
 
         /// <summary>
+        /// The answer given to the message boxes; None closes them.
+        /// </summary>
+        public DialogResult Answer;
+
+        /// <summary>
         /// Last action: waits for the end of the operation, keeps the grid lines and closes.
         /// </summary>
         public static readonly Func<Form, bool> End = f => false;
@@ -54,7 +59,10 @@ namespace calravia.BtESUWizard.Tests
             foreach (Form other in Application.OpenForms.Cast<Form>().Where(f => !(f is FormBtESUWizard) && f.Visible).ToList())
             {
                 Boxes.Add(other.Text + ": " + string.Join(" ", other.Controls.Cast<Control>().Select(c => c.Text)));
-                other.Close();
+                if (Answer != DialogResult.None)
+                    other.DialogResult = Answer;
+                else
+                    other.Close();
                 return;
             }
             if (wiz == null || !wiz.Visible)

@@ -209,6 +209,31 @@ namespace calravia.BtESUWizard.Tests
             Assert.True(File.Exists(Path.Combine(dev, "firmware", "fw-2.3.4.fwz")));
         }
 
+        /// <summary>
+        /// A device whose recovery is corrupted (status 2) is restored only when the user agrees;
+        /// declining ends the operation.
+        /// </summary>
+        [Theory]
+        [InlineData(DialogResult.Yes, true, "0")]
+        [InlineData(DialogResult.No, false, "2")]
+        public void LastFwVersion_OnADeviceNeedingRecovery_RestoresItOnlyWhenTheUserAgrees(DialogResult answer, bool expected, string status)
+        {
+            string dev = W.NewFolder("dev"), work = W.NewFolder("work");
+            File.WriteAllText(Path.Combine(dev, "device.ini"), "status=2");
+            W.UseDevice(dev);
+            W.Zip(work, "fw-2.3.4.fwz", "fp", "version.txt", "2.3.4");
+            List<BTFileInfo> files = new List<BTFileInfo>();
+            bool completed;
+
+            using (W d = new W(W.Next, W.Next, W.End) { Answer = answer })
+            {
+                completed = RunWithRules(OperationType.FirmwareUpdateLastFwVersion, SupportedProtocol.USB, work, work, ref files, null, "1.0");
+                Assert.False(d.TimedOut);
+            }
+            Assert.Equal(expected, completed);
+            Assert.Equal(status, W.DeviceValue(dev, "status"));
+        }
+
         [Fact]
         public void FirmwareUpdateUboot_OnTheChosenSerialPort_WritesFirmwareAndRecovery()
         {

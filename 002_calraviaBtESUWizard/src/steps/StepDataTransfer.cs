@@ -537,14 +537,15 @@ namespace calravia.BtESUWizard.steps
                     { 
                         case 2:
                         case 3:
-                            // Statuses 2 and 3 need the user's consent. Answering No leaves the
-                            // method directly.
+                            // Statuses 2 and 3 need the user's consent. Answering No ends the
+                            // operation as aborted.
                             DialogResult result = SafeMessageBoxYesNo(GenericUtility.RM.GetString("steps.StepDataTransfer.startFullFwUpdate.uplWarning"), GenericUtility.RM.GetString("gen.msg.attention"), MessageBoxIcon.Question);
                             switch (result)
                             {
                                 case DialogResult.Yes:
                                     break;
                                 case DialogResult.No:
+                                    EndOfOperation(OpResult.Aborded);
                                     return;
                             }
                             break;
@@ -562,7 +563,7 @@ namespace calravia.BtESUWizard.steps
                             btESUProtocol.BeginFirmwareUpdate(p, ref paramArgs);
                             break;
                         case 2:
-                            paramArgs = BuildParams(OperationType.FirmwareUpdateRecovery, out p);
+                            paramArgs = BuildParams(OperationType.FirmwareUpdate, out p);
                             btESUProtocol.BeginFirmwareUpdateRecovery(p, ref paramArgs);
                             break;
                         case 3:
