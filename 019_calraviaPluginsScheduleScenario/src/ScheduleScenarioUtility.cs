@@ -629,26 +629,24 @@ namespace calravia.Plugins.ScheduleScenario
 
             if ((item.DefinedCondition & DefinedConditions.Start) == DefinedConditions.Start)
             {
-                // Values are inserted without escaping. A description with "<" or "&" makes markup
-                // that LoadXml will reject when read back.
                 xmlData += string.Format("<wherestart>{0}</wherestart>", item.StartWhere) +
                     string.Format("<whatstart>{0}</whatstart>", item.StartWhat) +
-                    string.Format("<descrstart>{0}</descrstart>", item.StartDescr);
+                    string.Format("<descrstart>{0}</descrstart>", System.Security.SecurityElement.Escape(item.StartDescr));
             }
             if ((item.DefinedCondition & DefinedConditions.Stop) == DefinedConditions.Stop)
             {
                 xmlData += string.Format("<wherestop>{0}</wherestop>", item.StopWhere) +
                     string.Format("<whatstop>{0}</whatstop>", item.StopWhat) +
-                    string.Format("<descrstop>{0}</descrstop>", item.StopDescr);
+                    string.Format("<descrstop>{0}</descrstop>", System.Security.SecurityElement.Escape(item.StopDescr));
             }
             if ((item.DefinedCondition & DefinedConditions.ActivateAndDeactivate) == DefinedConditions.ActivateAndDeactivate)
             {
                 xmlData += string.Format("<whereattiva>{0}</whereattiva>", item.ActivateWhere) +
                     string.Format("<whatattiva>{0}</whatattiva>", item.ActivateWhat) +
-                    string.Format("<descrattiva>{0}</descrattiva>", item.ActivateDescr);
+                    string.Format("<descrattiva>{0}</descrattiva>", System.Security.SecurityElement.Escape(item.ActivateDescr));
                 xmlData += string.Format("<wheredisattiva>{0}</wheredisattiva>", item.DeactivateWhere) +
                     string.Format("<whatdisattiva>{0}</whatdisattiva>", item.DeactivateWhat) +
-                    string.Format("<descrdisattiva>{0}</descrdisattiva>", item.DeactivateDescr);
+                    string.Format("<descrdisattiva>{0}</descrdisattiva>", System.Security.SecurityElement.Escape(item.DeactivateDescr));
             }
 
             return xmlData;

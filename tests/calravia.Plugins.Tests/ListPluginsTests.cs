@@ -80,12 +80,16 @@ namespace calravia.Plugins.Tests
 
             ShowAndDrive(plugin, (form, grid) =>
             {
-                Edit(grid, 6, "Buongiorno");
+                Edit(grid, 6, "Luci & TV");
                 form.uiButtonConfirm.PerformClick();
             });
 
             Assert.Equal(Response.RESP_OK, plugin.GetResponse());
-            Assert.Equal("Buongiorno", ((ScheduleScenarioEntity)plugin.GetValues()[0]).StartDescr);
+            Assert.Equal("Luci & TV", ((ScheduleScenarioEntity)plugin.GetValues()[0]).StartDescr);
+            // Saved as the project stores it and read back.
+            ScheduleScenarioUtility saved = new ScheduleScenarioUtility("it", false, 0);
+            saved.SetXmlData(plugin.GetXmlData());
+            Assert.Equal("Luci & TV", ((ScheduleScenarioEntity)saved.GetValues()[0]).StartDescr);
         }
 
         [Fact]
